@@ -1,0 +1,25 @@
+Namespace DLS
+''' <summary>
+''' DLS level 1 destination codes; the high byte groups them, e.g. 260 = &amp;H104 for LFO, 518 =
+''' &amp;H206 for EG1.
+''' </summary>
+Public Enum art1_Destinations As UShort
+    CONN_DST_NONE = 0
+    CONN_DST_ATTENUATION = 1
+    CONN_DST_RESERVED = 2
+    CONN_DST_PITCH = 3
+    CONN_DST_PAN = 4
+    CONN_DST_LFO_FREQUENCY = 260
+    CONN_DST_LFO_STARTDELAY = 261
+    CONN_DST_EG1_ATTACKTIME = 518
+    CONN_DST_EG1_DECAYTIME = 519
+    CONN_DST_EG1_RESERVED = 520
+    CONN_DST_EG1_RELEASETIME = 521
+    CONN_DST_EG1_SUSTAINLEVEL = 522
+    CONN_DST_EG2_ATTACKTIME = 778
+    CONN_DST_EG2_DECAYTIME = 779
+    CONN_DST_EG2_RESERVED = 780
+    CONN_DST_EG2_RELEASETIME = 781
+    CONN_DST_EG2_SUSTAINLEVEL = 782
+End Enum
+End Namespace

@@ -1,0 +1,53 @@
+Partial Class frmMidiBand
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BtnDecTEMPO As System.Windows.Forms.Button
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents btnDP_Delete As System.Windows.Forms.Button
+    Friend WithEvents btnDP_Edit As System.Windows.Forms.Button
+    Friend WithEvents btnDP_CreateNew As System.Windows.Forms.Button
+    Friend WithEvents btnDP_Play As System.Windows.Forms.Button
+    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents ComboGtrHit As System.Windows.Forms.ComboBox
+    Friend WithEvents ListBox4 As System.Windows.Forms.ListBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents TrkBar_GuitarVOL As System.Windows.Forms.TrackBar
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents ComboBassHit As System.Windows.Forms.ComboBox
+    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents TrkBar_BassVOL As System.Windows.Forms.TrackBar
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents DPatternEditorControl1 As DPatternEditorControl
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents LinkLabel1 As System.Windows.Forms.LinkLabel
+    Friend WithEvents ChordEditModeButton As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuWholeN As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHalfN As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuQuarterN As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEighthN As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTriplet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHalfNTriplet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuQuarterNTriplet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEighthNTriplet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents TrkBar_DrumsVOL As System.Windows.Forms.TrackBar
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents BtnPlay As System.Windows.Forms.Button
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents BtnStop As System.Windows.Forms.Button
+    Friend WithEvents btnSaveAs As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BtnRepeat As System.Windows.Forms.Button
+    Friend WithEvents Timer_Playback As System.Windows.Forms.Timer
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+End Class
