@@ -1610,4 +1610,56 @@ Partial Class frmSetup
         Me.ResumeLayout(False)
 
     End Sub
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents lblStringColor7 As System.Windows.Forms.Label
+    Friend WithEvents lblStringColor4 As System.Windows.Forms.Label
+    Friend WithEvents lblStringColor5 As System.Windows.Forms.Label
+    Friend WithEvents lblStringColor2 As System.Windows.Forms.Label
+    Friend WithEvents lblStringColor0 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents lblStringColor6 As System.Windows.Forms.Label
+    Friend WithEvents lblStringColor3 As System.Windows.Forms.Label
+    Friend WithEvents lblStringColor1 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents BtnStringColor7 As System.Windows.Forms.Button
+    Friend WithEvents BtnStringColor4 As System.Windows.Forms.Button
+    Friend WithEvents BtnStringColor5 As System.Windows.Forms.Button
+    Friend WithEvents BtnStringColor2 As System.Windows.Forms.Button
+    Friend WithEvents BtnStringColor0 As System.Windows.Forms.Button
+    Friend WithEvents BtnStringColor6 As System.Windows.Forms.Button
+    Friend WithEvents btnFretColor2 As System.Windows.Forms.Button
+    Friend WithEvents BtnStringColor3 As System.Windows.Forms.Button
+    Friend WithEvents BtnStringColor1 As System.Windows.Forms.Button
+    Friend WithEvents btnStringColorDef0 As System.Windows.Forms.Button
+    Friend WithEvents btnFretColor1 As System.Windows.Forms.Button
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents TrackBar4 As System.Windows.Forms.TrackBar
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents TrackBar3 As System.Windows.Forms.TrackBar
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TrackBar2 As System.Windows.Forms.TrackBar
+    Friend WithEvents TrackBar1 As System.Windows.Forms.TrackBar
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+
 End Class

@@ -729,4 +729,49 @@ Partial Class frmTabViewer
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnNew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnOpen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnCut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnPaste As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnInsertTabBlock As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnUndo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnRedo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PlayButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents StopButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents JumpBackButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents JumpAheadButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnZoom As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ZoomMnuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomMnuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomMnuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomMnuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomMnuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveAsToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents EditToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
 End Class

@@ -1,0 +1,4 @@
+Namespace DLS
+    Public Class DLS_Synth
+    End Class
+End Namespace

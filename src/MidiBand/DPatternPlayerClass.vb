@@ -1,0 +1,2 @@
+Public Class DPatternPlayerClass
+End Class

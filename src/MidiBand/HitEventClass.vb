@@ -1,0 +1,2 @@
+Public Class HitEventClass
+End Class

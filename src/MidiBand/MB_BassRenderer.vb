@@ -1,0 +1,2 @@
+Public Class MB_BassRenderer
+End Class

@@ -1,0 +1,2 @@
+Public Class PatchListITEM
+End Class

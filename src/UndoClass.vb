@@ -1,0 +1,2 @@
+Public Class UndoClass
+End Class

@@ -1,0 +1,3 @@
+Public Class frmExEarTraining_FretboardNotes_Guitar
+    Inherits frmExTemplate
+End Class

@@ -1,0 +1,3 @@
+Public Class frmExEarTraining_KeyChords
+    Inherits frmExTemplate
+End Class

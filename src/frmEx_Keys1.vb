@@ -1,0 +1,3 @@
+Public Class frmEx_Keys1
+    Inherits frmExTemplate
+End Class

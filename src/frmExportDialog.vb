@@ -1,0 +1,3 @@
+Public Class frmExportDialog
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmExportStatus
+    Inherits System.Windows.Forms.Form
+End Class

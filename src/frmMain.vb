@@ -1,0 +1,3 @@
+Public Class frmMain
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmSavePatternDialog
+    Inherits System.Windows.Forms.Form
+End Class
