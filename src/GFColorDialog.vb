@@ -10,6 +10,11 @@ Public Class GFColorDialog
         MyBase.New()
     End Sub
 
+    Public Sub New(ByVal owner As Form)
+        MyBase.New()
+        OwnerRect = owner.Bounds
+    End Sub
+
     Private Const WM_SETFOCUS As Integer = &H7
     Private Const WM_INITDIALOG As Integer = &H110
     Private Const WM_LBUTTONDOWN As Integer = &H201

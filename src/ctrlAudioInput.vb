@@ -60,6 +60,24 @@ Public Class ctrlAudioInput
             Next
             Data(1) = Value
         End Sub
+        ''' <summary>
+        ''' The value that fills most slots; Count gets how many slots hold it.
+        ''' </summary>
+        Public Function CurValue(ByRef Count As Integer) As DataType
+            Dim I, J, N As Integer
+            Count = 0
+            CurValue = Nothing
+            For I = 1 To Me.MaxElements
+                N = 0
+                For J = 1 To Me.MaxElements
+                    If Data(J).Equals(Data(I)) Then N += 1
+                Next
+                If N > Count Then
+                    Count = N
+                    CurValue = Data(I)
+                End If
+            Next
+        End Function
         Public Function DEBUG_GetData() As String
             Dim tmpA As Array
             tmpA = Data.Clone

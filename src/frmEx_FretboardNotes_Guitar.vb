@@ -491,7 +491,7 @@ Public Class frmEx_FretboardNotes_Guitar
         Label13.Visible = True
         Label14.Visible = True
         Label13.Text = GetNoteCaption_Translated(wQuestionClass.Note, wQuestionClass.Accidental)
-        Label14.Text = MultiLNG_Class.GetCaption("frmEx_FretboardNotes_WithGuitar.label14", "in the %1 string ? (play on instrument)", GetNumberWithSuffix(wQuestionClass.StringN, MultiLNG_Class.GetCaption("frmTuner.NumbersMode")))
+        Label14.Text = MultiLNG_Class.GetCaption("frmEx_FretboardNotes_WithGuitar.label14", "in the %1 string ? (play on instrument)", GetNumberWithSuffix(wQuestionClass.StringN, MultiLNG_Class.GetCaption("frmTuner.NumbersMode", "")))
         Label14.Left = Label13.Left + Label13.Width
         ' Positions are set after the text because AutoSize widths change with the translated
         ' captions.
@@ -547,7 +547,7 @@ Public Class frmEx_FretboardNotes_Guitar
         ' Zoom moves in 0.25 steps between 0.5 and 1.25. Str writes a period as the decimal
         ' separator and Val at load reads one, so the saved text round-trips in any culture.
         If CtrlAutomatedFretboard1.ZoomFactor < 1.25 Then
-            CtrlAutomatedFretboard1.ZoomFactor += 0.25
+            CtrlAutomatedFretboard1.ZoomFactor += 0.25!
             Settings.AppSettings.FormsSettings.SetValue(Me, "ZoomFactor", Str(CtrlAutomatedFretboard1.ZoomFactor))
         End If
 
@@ -558,7 +558,7 @@ Public Class frmEx_FretboardNotes_Guitar
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         If CtrlAutomatedFretboard1.ZoomFactor > 0.5 Then
-            CtrlAutomatedFretboard1.ZoomFactor -= 0.25
+            CtrlAutomatedFretboard1.ZoomFactor -= 0.25!
             Settings.AppSettings.FormsSettings.SetValue(Me, "ZoomFactor", Str(CtrlAutomatedFretboard1.ZoomFactor))
         End If
 

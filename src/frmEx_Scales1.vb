@@ -227,7 +227,7 @@ Public Class frmEx_Scales1
                 ' Each degree label's Tag holds a zero-based index into ScaleNotes. It is shown
                 ' only once that degree has been found, with Tag + 1 as its ordinal.
                 If PartialAnswer.Contains(CInt(lbl.Tag)) Then
-                    lbl.Text = GetNumberWithSuffix(CInt(lbl.Tag) + 1, MultiLNG_Class.GetCaption("frmEx_Scales1.NumbersMode")) & "- " & _
+                    lbl.Text = GetNumberWithSuffix(CInt(lbl.Tag) + 1, MultiLNG_Class.GetCaption("frmEx_Scales1.NumbersMode", "")) & "- " & _
                     GetNoteCaption(Q.ScaleNotes(CInt(lbl.Tag)), Q.Accidental)
                     lbl.Visible = True
                 Else

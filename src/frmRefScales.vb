@@ -128,7 +128,7 @@ Public Class frmRefScales
                 Ai.ID = IDCounter
                 IDCounter += 1
                 Ai.Text = FI.GetFixedCaption(A)
-                Ai.ToolTip = GetNumberWithSuffix(FI.Par1, GetCaption("frmRefScales.NumbersMode")) & GetCaption("frmRefScales.Message3", " degree")
+                Ai.ToolTip = GetNumberWithSuffix(FI.Par1, GetCaption("frmRefScales.NumbersMode", "")) & GetCaption("frmRefScales.Message3", " degree")
                 .ItemList.Add(Ai)
             Next
             For Each FI In PositionsL
@@ -473,7 +473,7 @@ Public Class frmRefScales
                 End If
             Next
             For Each Io As ctrlFretboard_Item_Class In .ItemList
-                Io.ToolTip = GetNumberWithSuffix(Deg(Io.FretObj.NoteN), GetCaption("frmRefScales.NumbersMode")) & GetCaption("frmRefScales.Message3", " degree")
+                Io.ToolTip = GetNumberWithSuffix(Deg(Io.FretObj.NoteN), GetCaption("frmRefScales.NumbersMode", "")) & GetCaption("frmRefScales.Message3", " degree")
             Next
         End With
 

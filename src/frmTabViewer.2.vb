@@ -28,6 +28,9 @@ Partial Public Class frmTabViewer
     Private AllowTextFormat, AllowFretboardUpdate As Boolean
     Private BaseTabDelayMS
     Private FileChanged As Boolean
+    Private CurFilePath As String
+    Private CurrentTabLines As List(Of TabLineInfoClass)
+    Private CommonPatches() As Integer
     Private LoadingFormFLAG As Boolean   'Prevents control events from firing event when they are being initialized
 
     Private Midi As Instrument_midi_Class
@@ -160,7 +163,7 @@ Partial Public Class frmTabViewer
                         ' JumpBackTab, the caret is first placed on the nearest tab line above the
                         ' block's first line, so the next upward search starts there.
                         If res <> EndResultEnum1.Ended Then
-                            If res = EndResultEnum2.JumpBackTab Then
+                            If res = EndResultEnum2.JumpPreviousTab Then
                                 'Make highest tabline 1st text line of tabline
                                 TabLine = CType(Block.Item(1), TabLineInfoClass)
                                 TextParser.curCharPos = TabLine.RTFStartChar

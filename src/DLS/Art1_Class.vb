@@ -11,7 +11,7 @@ Namespace DLS
             f.ReadData_Int32(cbCOnnectionSize)
             f.ReadData_Int32(cConnectionBlocks)
 
-            Dim available As Long = CLng(f.ChunkInfo(wI).DataSize) - Math.Max(cbCOnnectionSize, 0)
+            Dim available As Long = CLng(f.Chunk(wI).DataSize) - Math.Max(cbCOnnectionSize, 0)
             If cConnectionBlocks < 0 OrElse available < CONNECTION_BLOCK_SIZE Then
                 cConnectionBlocks = 0
             ElseIf cConnectionBlocks > available \ CONNECTION_BLOCK_SIZE Then

@@ -56,7 +56,7 @@ Namespace DLS
             pOwnerID = OwnerID
             Dim parentIndex As Integer = wI
             While f.ValidChunk(wI) And f.IsParent(wI, parentIndex)
-                With f.ChunkInfo(wI)
+                With f.Chunk(wI)
                     If .ID = "INAM" Then f.ReadAllChunkData_ToString(wI, pName, .DataSize - 1)
 
                     If .ID = "LIST" And .ExtraId = "rgn " Then
@@ -66,7 +66,7 @@ Namespace DLS
                     Else
                         If .ID = "insh" Then
                             f.ReadData_SetPosition(wI)
-                            f.ReadData_Int32()
+                            f.ReadData_Int32(0)
                             f.ReadData_Int32(pMidiBank)
                             f.ReadData_Int32(pMidiInstrumentN)
 

@@ -16,7 +16,7 @@ Namespace DLS
         Public Sub New(ByVal f As RiffParserClass, ByRef wI As Integer)
             Dim parentIndex As Integer = wI
             While f.ValidChunk(wI) And f.IsParent(wI, parentIndex)
-                With f.ChunkInfo(wI)
+                With f.Chunk(wI)
                     Select Case .ID
                         Case "art1"
                             art1 = New Art1_Class(f, wI)

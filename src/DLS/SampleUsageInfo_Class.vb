@@ -24,8 +24,8 @@ Namespace DLS
 
             If cSampleLoops = 1 Then
                 f.ReadData_SetPosition(wIndex, cbSize)
-                f.ReadData_Int32()
-                f.ReadData_Int32()
+                f.ReadData_Int32(0)
+                f.ReadData_Int32(0)
                 f.ReadData_Int32(ulLoopStart) 'zero-indexed
                 f.ReadData_Int32(ulLoopLength)
             End If

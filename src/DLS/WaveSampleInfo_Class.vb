@@ -30,7 +30,7 @@ Namespace DLS
         Public Sub New(ByVal f As RiffParserClass, ByRef wI As Integer, ByVal Optional SkipSampleData As Boolean = False)
             Dim parentIndex As Integer = wI
             While f.ValidChunk(wI) And f.IsParent(wI, parentIndex)
-                With f.ChunkInfo(wI)
+                With f.Chunk(wI)
                     Select Case .ID
                         Case "fmt "
                             WaveFormat = New WaveFormatInfo_Class(f, wI)
