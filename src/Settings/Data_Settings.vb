@@ -330,7 +330,7 @@ Public Module AppSettings
         Save_ScalesCol()
         Save_ChordsCol()
 
-        util_Class.SerializeOBJ_ToFile(util_Class.GetPath(My.Settings.SettingsPath, "Jamband.xml"), JamBand)
+        util_Class.SerializeOBJ_ToFile(util_Class.GetPath(My.Settings.SettingsPath, "JamBand.xml"), JamBand)
         util_Class.SerializeOBJ_ToFile(util_Class.GetPath(My.Settings.SettingsPath, "Global.xml"), [Global])
         util_Class.SerializeOBJ_ToFile(util_Class.GetPath(My.Settings.SettingsPath, "WindowsSize.xml"), WindowsSize)
         util_Class.SerializeOBJ_ToFile(util_Class.GetPath(My.Settings.SettingsPath, "FormsSettings.xml"), FormsSettings)
