@@ -7,6 +7,19 @@ Partial Public Class frmMidiBand
 
     Public WithEvents Player As MidiBand.MB_Player
 
+    Public Sub New()
+        ThreadLock = New Object
+        DefaultGuitarPatches = New List(Of PatchListITEM)
+        DefaultBassPatches = New List(Of PatchListITEM)
+        Clipboard = New List(Of MidiBand.Event_Class)
+        UndoList = New Stack(Of UndoClass)
+        RedoList = New Stack(Of UndoClass)
+        MsgHandler = MessageClasses.MsgManager.CreateNewHandler()
+        RepeatButton_Color = Color.LightGreen
+
+        InitializeComponent()
+    End Sub
+
     ''' <summary>
     ''' The order of entries in each list is also their index in ListBox1 and ListBox4, because
     ''' ActivateProject selects by list index. Reordering or inserting entries changes which patch a
@@ -98,7 +111,7 @@ Partial Public Class frmMidiBand
 
     End Sub
 
-    Private Sub frmMidiBand_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmMidiBand_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Both players are stopped before asking to save. If the user cancels the close, playback
         ' stays stopped.
@@ -110,19 +123,20 @@ Partial Public Class frmMidiBand
             e.Cancel = True
         Else
             Player = Nothing
+            MessageClasses.MsgManager.RemoveHandler(MsgHandler)
             MsgHandler = Nothing
             System.GC.Collect()
         End If
 
     End Sub
 
-    Private Sub frmMidiBand_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmMidiBand_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If DPatternEditorControl1.HasFocus() Then
             DPatternEditorControl1.DPatternEditorControl_KeyDown(sender, e)
         End If
     End Sub
 
-    Private Sub frmMidiBand_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub frmMidiBand_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         If e.KeyChar = " " Then
             If Player.IsPlaying Then
                 ' A focused button already treats the space key as a click, so calling the handler
@@ -132,7 +146,7 @@ Partial Public Class frmMidiBand
         End If
     End Sub
 
-    Private Sub frmMidiBand_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmMidiBand_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ' On screens shorter than 768 pixels the minimum height drops to 520 and the panels move
         ' to the top.
@@ -209,6 +223,10 @@ Partial Public Class frmMidiBand
 
         TextBox1.Text = ActiveProject.BPM
 
+        HScrollBar1.Value = ActiveProject.TransposeVal
+        CurTransposeValue = ActiveProject.TransposeVal
+        lblTranspose.Text = " = " & CStr(CurTransposeValue)
+
         pvUpdateRepeatButton()
 
         CheckCount.Checked = ActiveProject.CountBeforePlayback
@@ -221,7 +239,7 @@ Partial Public Class frmMidiBand
             Case 4 : BeatsPerBar_Click(mnuTimeSig3, Nothing)
         End Select
 
-        For Each itm1 As ToolStripMenuItem In ChordEditModeButton.DropDownItems
+        For Each itm1 As ToolStripItem In ChordEditModeButton.DropDownItems
             ' Items without a tag are skipped. If no tag matches ChordWorkLength, the edit length
             ' menu keeps its current choice.
             If itm1.Tag <> "" Then

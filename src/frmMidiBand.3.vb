@@ -739,10 +739,134 @@ Partial Public Class frmMidiBand
             If wIndex <> -1 Then
                 ActiveProject.EventList(wIndex).UseCustom_DrumPattern = True
                 ActiveProject.EventList(wIndex).XML_CustomDrumPattern = DPatternEditorControl1.GetXMLString
+                ActiveProject.ProjectChanged = True
                 EventListSmallView.Process_ListChange(Me)
                 EventListView.Process_ListChange(Me)
             End If
         End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Loads the chord's pattern (its custom one, or the named pattern it plays, started where the
+    ''' chord falls in it) into the pattern editor and links the editor to the chord.
+    ''' </summary>
+    Private Sub util_ShowEventDrumPattern(ByVal wEvent As MidiBand.Event_Class)
+
+        If DPatternEditorControl1_EventID = wEvent.ID Then Exit Sub
+
+        Dim WasPlaying As Boolean = DPatternEditorControl1.isPlaying
+        DPatternEditorControl1.StopPlayback()
+
+        If wEvent.UseCustom_DrumPattern Then
+            If Not DPatternEditorControl1.LoadFromXMLString(wEvent.XML_CustomDrumPattern, True, "", 0) Then Exit Sub
+        Else
+            Dim StartBeatN As Double
+            Dim sFileName As String = ActiveProject.GetEventDrumPattern(ActiveProject.GetEventIndex(wEvent.ID), StartBeatN)
+            If sFileName = "" Then Exit Sub
+            ListBox2_Skip_SelectedIndexChanged = True
+            ListBox2.SelectedItem = sFileName
+            pVar1 = ListBox2.SelectedItem
+            ListBox2_Skip_SelectedIndexChanged = False
+            If Not DPatternEditorControl1.LoadFromFile(sFileName, wEvent.BeatPos - StartBeatN) Then Exit Sub
+        End If
+
+        DPatternEditorControl1_EventID = wEvent.ID
+        util_RemoveDPatternEditor_Undos()
+        If WasPlaying Then DPatternEditorControl1.StartPlayback(0)
+
+    End Sub
+
+    ''' <summary>
+    ''' Drops the pattern editor's steps from both lists, keeping the order of the others; the
+    ''' editor's own undo history went with the pattern it had loaded.
+    ''' </summary>
+    Private Sub util_RemoveDPatternEditor_Undos()
+
+        For Each wList As Stack(Of UndoClass) In New Stack(Of UndoClass)() {UndoList, RedoList}
+            Dim Kept() As UndoClass = wList.Where(Function(u) u.UndoType <> UndoClass.UndoType_Enum.DrumPatternUndo).ToArray()
+            wList.Clear()
+            For i As Integer = Kept.Length - 1 To 0 Step -1
+                wList.Push(Kept(i))
+            Next
+        Next
+        util_UpdateUndoButtons()
+
+    End Sub
+
+    Private Sub DPatternEditorControl1_UndoModified(ByVal UndoType As DPatternEditorControl.UndoModified_Enum) Handles DPatternEditorControl1.UndoModified
+
+        Select Case UndoType
+            Case DPatternEditorControl.UndoModified_Enum.UndoSnapshotAdded
+                UndoList.Push(New UndoClass With {.UndoType = UndoClass.UndoType_Enum.DrumPatternUndo, .Caption = MultiLNG_Class.GetCaption("frmMidiBand.Message74", "Drum pattern", "", "", "", "")})
+                RedoList.Clear()
+            Case DPatternEditorControl.UndoModified_Enum.Undo
+                If UndoList.Count > 0 AndAlso UndoList.Peek.UndoType = UndoClass.UndoType_Enum.DrumPatternUndo Then RedoList.Push(UndoList.Pop)
+            Case DPatternEditorControl.UndoModified_Enum.Redo
+                If RedoList.Count > 0 AndAlso RedoList.Peek.UndoType = UndoClass.UndoType_Enum.DrumPatternUndo Then UndoList.Push(RedoList.Pop)
+        End Select
+        util_UpdateUndoButtons()
+
+    End Sub
+
+    Private Sub btnDrumPattern_FirstChord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDrumPattern_FirstChord.Click
+
+        If EventList.Count = 0 Then Exit Sub
+        util_SetEventsDrumPattern(New MidiBand.Event_Class() {EventList(0)})
+
+    End Sub
+
+    Private Sub btnDrumPattern_SelChord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDrumPattern_SelChord.Click
+
+        util_SetEventsDrumPattern(EventList.Where(Function(evt) evt.Selected).ToArray())
+
+    End Sub
+
+    ''' <summary>
+    ''' Gives the chords the pattern selected in ListBox2 in place of their own or custom one.
+    ''' </summary>
+    Private Sub util_SetEventsDrumPattern(ByVal wEvents() As MidiBand.Event_Class)
+
+        Dim sFileName As String = ListBox2.SelectedItem
+        If sFileName = "" OrElse wEvents.Length = 0 Then Exit Sub
+
+        AddUNDO(MultiLNG_Class.GetCaption("frmMidiBand.Message75", "Set drum pattern", "", "", "", ""))
+        For Each wEvent As MidiBand.Event_Class In wEvents
+            wEvent.DrumsPattern = sFileName
+            wEvent.UseCustom_DrumPattern = False
+            wEvent.XML_CustomDrumPattern = ""
+            If EventList.IndexOf(wEvent) = 0 Then ActiveProject.DrumsSettings.DrumsPattern_FileName = sFileName
+        Next
+        DPatternEditorControl1_EventID = -1
+        EventListView.Process_ListChange(Me)
+        EventListSmallView.Process_ListChange(Me)
+        util_UpdatePlayerProject(True)
+
+    End Sub
+
+    Private Sub btnSmallView_Edit_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSmallView_Edit.CheckedChanged
+
+        EventListSmallView.EditMode = btnSmallView_Edit.Checked
+        EventListSmallView.Invalidate()
+
+    End Sub
+
+    ''' <summary>
+    ''' A hit clicked in the small view's edit mode goes to the pattern editor, linked to that
+    ''' chord, which keeps the change as the chord's custom pattern.
+    ''' </summary>
+    Private Sub EventListSmallView_DrumPattern_DoMod(ByVal EventID As UInteger, ByVal ModInfo As DPatternEditorControl.DrumPattern_ModInfo) Handles EventListSmallView.DrumPattern_DoMod
+
+        Dim wEvent As MidiBand.Event_Class = util_GetEventFromID(EventID)
+        If wEvent Is Nothing Then Exit Sub
+        util_ShowEventDrumPattern(wEvent)
+        If DPatternEditorControl1_EventID = EventID Then DPatternEditorControl1.DoMod(ModInfo)
+
+    End Sub
+
+    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
+
+        Global_frmHelp.ShowTopic("jam band")
 
     End Sub
 

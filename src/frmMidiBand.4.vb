@@ -79,6 +79,31 @@ Partial Public Class frmMidiBand
         ActiveProject.ProjectChanged = True
     End Sub
 
+    Private Sub TrkBar_DrumsReverb_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrkBar_DrumsReverb.Scroll
+        ActiveProject.DrumsSettings.ReverbLevel = TrkBar_DrumsReverb.Value
+        Player.SetChannelsReverb()
+        ActiveProject.ProjectChanged = True
+    End Sub
+
+    Private Sub TrkBar_GuitarReverb_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrkBar_GuitarReverb.Scroll
+        ActiveProject.GuitarSettings.ReverbLevel = TrkBar_GuitarReverb.Value
+        Player.SetChannelsReverb()
+        ActiveProject.ProjectChanged = True
+    End Sub
+
+    Private Sub chk_DrumsCompress_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_DrumsCompress.CheckedChanged
+        ActiveProject.DrumsSettings.CompressSound = chk_DrumsCompress.Checked
+        Player.SetDrumsCompression()
+        ActiveProject.ProjectChanged = True
+    End Sub
+
+    Private Sub chk_DrumsRealSamples_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_DrumsRealSamples.CheckedChanged
+        ' Real samples use drum kit 70 when the sound set has it.
+        ActiveProject.DrumsSettings.UseRealSamples = chk_DrumsRealSamples.Checked
+        Player.SetChannelsPatch()
+        ActiveProject.ProjectChanged = True
+    End Sub
+
     Private Sub ListBox4_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox4.SelectedIndexChanged
         Dim I As Integer
         I = ListBox4.SelectedIndex
@@ -260,7 +285,7 @@ Partial Public Class frmMidiBand
     ''' Returns True only after the project file was actually written. With no filename yet it
     ''' defers to Save As, whose cancel gives False.
     ''' </summary>
-    Private Function btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean
+    Private Function btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean Handles btnSave.Click
         If ActiveProject.Filename = "" Then
             util_StopIfPlaying()
             Return btnSaveAs_Click(Nothing, Nothing)
@@ -275,7 +300,7 @@ Partial Public Class frmMidiBand
         Return False
     End Function
 
-    Private Function btnSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean
+    Private Function btnSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean Handles btnSaveAs.Click
 
         Dim strFilename As String
 
@@ -415,6 +440,9 @@ Partial Public Class frmMidiBand
             util_SetActiveProject(mProject)
             ActiveProject.CreateNewProject()
             ActivateProject()
+            UndoList.Clear()
+            RedoList.Clear()
+            util_UpdateUndoButtons()
             pvUpdateWindowTitle()
         End If
     End Sub
@@ -543,7 +571,7 @@ Partial Public Class frmMidiBand
         ActiveProject.CountBeforePlayback = CheckCount.Checked
     End Sub
 
-    Private Sub frmMidiBand_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMidiBand_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         ' Heights are derived from the small view's top edge with an 8 px gap, so the small view
         ' is the anchor.
@@ -705,11 +733,11 @@ Partial Public Class frmMidiBand
 
     End Sub
 
-    Private Sub frmMidiBand_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMidiBand_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeBegin
         ResizingForm = True
     End Sub
 
-    Private Sub frmMidiBand_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMidiBand_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         ResizingForm = False
 
         TabPage1.Refresh()
@@ -748,7 +776,7 @@ Partial Public Class frmMidiBand
         e.Graphics.FillRectangle(Brush, Panel3.Left + 2, Panel3.Top + 2, Panel3.Width, Panel3.Height)
     End Sub
 
-    Private Sub frm_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If DPI.GetDpiX <> 96 Then
             'due to a bug in winforms the form must be re-sized to get a correct layout
             Me.Width = Me.Width + 1

@@ -346,12 +346,12 @@ Public Class MB_Player
         If DoCount Then
             Dim HalfBeat, tmpBeat As Double
             HalfBeat = RenderRate
+            BeatsPBuff = wProject.BeatsPerBar
             LastArrayUB = CInt(BeatsPBuff * HalfBeat)
             If LastArrayUB * 2 > ReadBuffer.GetUpperBound(0) Then
                 ReDim ReadBuffer(LastArrayUB * 2)
             End If
 
-            BeatsPBuff = wProject.BeatsPerBar
 
             For tmpBeat = 0 To BeatsPBuff - 1
                 ' One click on note 37 at velocity 110 per beat, the same as the live and MIDI
