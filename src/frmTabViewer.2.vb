@@ -21,6 +21,7 @@ Partial Public Class frmTabViewer
     ''' This is a Win32 message: wParam 0 stops repainting and 1 resumes it.
     ''' </summary>
     Private Const WM_SETREDRAW As Integer = 11
+    Private Declare Function HideCaret Lib "user32" (ByVal hWnd As IntPtr) As Integer
     ''' <summary>
     ''' AllowTextFormat False makes TextChanged skip formatting. AllowFretboardUpdate False blocks
     ''' fretboard updates on selection changes.
