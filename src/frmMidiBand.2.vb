@@ -93,8 +93,6 @@ Partial Public Class frmMidiBand
             EVNT.DrumsPattern = ActiveProject.DrumsSettings.DrumsPattern_FileName
         End If
 
-        util_UpdatePlayerProject(False)
-
         EVNT.Selected = True
         EventList.Insert(X, EVNT)
 
@@ -102,6 +100,8 @@ Partial Public Class frmMidiBand
         ' new chord.
         Reset_EventsStartTime()
         Reset_EventsTranspose()
+
+        util_UpdatePlayerProject(False)
 
         EventListView.Process_ListChange(Me)
         EventListSmallView.Process_ListChange(Me)

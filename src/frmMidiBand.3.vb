@@ -131,6 +131,7 @@ Partial Public Class frmMidiBand
                     Else
                         Paste_Events(0)
                     End If
+                    util_UpdatePlayerProject()
                     EventListSmallView.Process_ListChange(Me)
                     EventListView.Process_ListChange(Me)
                     EventListView.ScrollToSelectedEvent(0)
@@ -311,8 +312,14 @@ Partial Public Class frmMidiBand
                             Else
                                 Player.ProjectChanged(True)
                             End If
+                        Else
+                            Player.ProjectChanged(True)
                         End If
+                    Else
+                        Player.ProjectChanged(True)
                     End If
+                Else
+                    Player.ProjectChanged(True)
                 End If
             Else
                 Player.ProjectChanged(True)

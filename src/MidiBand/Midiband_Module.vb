@@ -245,7 +245,7 @@ Public Class Event_Class
             If Me.wChordNote = NotesEnum.None Then Return NotesEnum.None
             ' The stored note is relative to TransposeValue; +60 keeps the Mod operand
             ' non-negative so the result is 0-11. Example: setting 2 with TransposeValue 5 stores
-            ' -3; reading gives (-3+5+60) Mod 12 = 2, and after TransposeValue becomes 7 it gives
+            ' 9; reading gives (9+5+60) Mod 12 = 2, and after TransposeValue becomes 7 it gives
             ' 4.
             Return ((Me.wChordNote + Me.TransposeValue + 60) Mod 12)
         End Get
@@ -254,8 +254,8 @@ Public Class Event_Class
             If value = NotesEnum.None Then
                 Me.wChordNote = NotesEnum.None
             Else
-                ' May be negative or above 11; the getter normalises it.
-                Me.wChordNote = value - Me.TransposeValue
+                ' Kept in 0-11, so it never reads as None (-1).
+                Me.wChordNote = (value - Me.TransposeValue + 12) Mod 12
             End If
         End Set
     End Property
