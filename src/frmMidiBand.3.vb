@@ -123,6 +123,9 @@ Partial Public Class frmMidiBand
                 AddUNDO(MultiLNG_Class.GetCaption("frmMidiBand.Message14", "Cut chord(s)", "", "", "", ""))
                 Copy_Events()
                 EventList_SpecialMessage(SpecialMessages_ENUM.Delete, Nothing, Nothing)
+                ' Delete pushed a second snapshot of the same list; one Undo must restore the cut.
+                UndoList.Pop()
+                util_UpdateUndoButtons()
             Case SpecialMessages_ENUM.Paste
                 If Clipboard.Count > 0 Then
                     AddUNDO(MultiLNG_Class.GetCaption("frmMidiBand.Message15", "Paste chord(s)", "", "", "", ""))
