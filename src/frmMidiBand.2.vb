@@ -122,6 +122,7 @@ Partial Public Class frmMidiBand
         If Not util_ConfirmChanges() Then
             e.Cancel = True
         Else
+            Player.FreeChannels()
             Player = Nothing
             MessageClasses.MsgManager.RemoveHandler(MsgHandler)
             MsgHandler = Nothing

@@ -712,6 +712,17 @@ Public Class MB_Player
         End If
     End Sub
 
+    ''' <summary>
+    ''' Gives back the two channels New locked, so the next player can lock them.
+    ''' </summary>
+    Public Sub FreeChannels()
+        If pvFreeChannels Then
+            Midi.UnLockChannel(ChannelID_Bass)
+            Midi.UnLockChannel(ChannelID_Guitar)
+            pvFreeChannels = False
+        End If
+    End Sub
+
     Private Sub PlayerThreadPROC()
         If DoCount Then
             Clock.Pause()
