@@ -53,7 +53,7 @@ Module MainModule
         ' The process drive and working directory move to the DllPath folder before the first BASS
         ' call and are not restored afterwards.
         Dim OldDir As String = util_Class.GetAbsolutePath(My.Settings.DllPath, False)
-        ChDrive(OldDir)
+        If OldDir Like "[A-Za-z]:*" Then ChDrive(OldDir)
         ChDir(OldDir)
         AppSettings.Audio.BassAvailable = InitBass(wHandle)
 
