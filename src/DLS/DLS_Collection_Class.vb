@@ -139,7 +139,7 @@ Public Class DLS_Collection_Class
         End If
 
         ' Walks the chunks in order for as long as they lie inside the root DLS chunk.
-        While (r.ValidChunk(SkipIndex) And r.IsParent(SkipIndex, RootIndex))
+        While (r.ValidChunk(SkipIndex) AndAlso r.IsParent(SkipIndex, RootIndex))
 
             Dim c As RiffParserClass.ChunkInfoCLASS = r.Chunk(SkipIndex)
             Select Case c.ID

@@ -55,7 +55,7 @@ Namespace DLS
             pID = wID
             pOwnerID = OwnerID
             Dim parentIndex As Integer = wI
-            While f.ValidChunk(wI) And f.IsParent(wI, parentIndex)
+            While f.ValidChunk(wI) AndAlso f.IsParent(wI, parentIndex)
                 With f.Chunk(wI)
                     If .ID = "INAM" Then f.ReadAllChunkData_ToString(wI, pName, .DataSize - 1)
 

@@ -15,7 +15,7 @@ Namespace DLS
 
         Public Sub New(ByVal f As RiffParserClass, ByRef wI As Integer)
             Dim parentIndex As Integer = wI
-            While f.ValidChunk(wI) And f.IsParent(wI, parentIndex)
+            While f.ValidChunk(wI) AndAlso f.IsParent(wI, parentIndex)
                 With f.Chunk(wI)
                     Select Case .ID
                         Case "art1"
@@ -40,7 +40,7 @@ Namespace DLS
                             f.ReadData_Int16(RangeKey.High)
                             f.ReadData_Int16(RangeVelocity.Low)
                             f.ReadData_Int16(RangeVelocity.High)
-                            f.ReadData_Int16()
+                            f.ReadData_Int16(0)
                             f.ReadData_Int16(KeyGroup)
 
 

@@ -29,7 +29,7 @@ Namespace DLS
 
         Public Sub New(ByVal f As RiffParserClass, ByRef wI As Integer, ByVal Optional SkipSampleData As Boolean = False)
             Dim parentIndex As Integer = wI
-            While f.ValidChunk(wI) And f.IsParent(wI, parentIndex)
+            While f.ValidChunk(wI) AndAlso f.IsParent(wI, parentIndex)
                 With f.Chunk(wI)
                     Select Case .ID
                         Case "fmt "
