@@ -322,6 +322,13 @@ Public Class ctrlFretboard
     End Function
 
     ''' <summary>
+    ''' Y of a string, on a whole pixel so that thin strings stay sharp.
+    ''' </summary>
+    Private Function StringY(ByVal StringN As Integer, ByVal Spacing As Single) As Single
+        Return CInt((StringN - 0.5F) * Spacing)
+    End Function
+
+    ''' <summary>
     ''' Screen X of a neck X in the view being drawn, mirrored when left handed.
     ''' </summary>
     Private Function ViewX(ByVal NeckX As Single) As Single
@@ -508,7 +515,7 @@ Public Class ctrlFretboard
             If Not WhiteMode AndAlso Setup.StringColorArray IsNot Nothing AndAlso S <= Setup.StringColorArray.GetUpperBound(0) Then
                 If Setup.StringColorArray(S).A <> 0 Then C = Setup.StringColorArray(S)
             End If
-            Dim Y As Single = (S - 0.5F) * Spacing
+            Dim Y As Single = StringY(S, Spacing)
             Dim StartFret As Integer = 0
             If wInstrument.BanjoStyleFretboard Then StartFret = wInstrument.Get_StringsStartFretN(S - 1)
             Dim X1 As Single = 0
@@ -574,7 +581,7 @@ Public Class ctrlFretboard
         Dim D As Single = ItemSize(Barre.FretN, Spacing)
         Dim CX As Single = (CellLeft(Barre.FretN) + CellRight(Barre.FretN)) / 2
         Dim W As Single = D * 0.7F
-        Dim Top As Single = (S1 - 0.5F) * Spacing - D / 2
+        Dim Top As Single = StringY(S1, Spacing) - D / 2
         Dim R As RectangleF = ViewRect(CX - W / 2, Top, W, (S2 - S1) * Spacing + D)
         If StoreRects Then Barre.Rect = Rectangle.Round(R)
 
@@ -604,7 +611,7 @@ Public Class ctrlFretboard
         Dim F As Integer = Item.FretObj.FretN
         Dim D As Single = ItemSize(F, Spacing)
         Dim CX As Single = (CellLeft(F) + CellRight(F)) / 2
-        Dim CY As Single = (Item.FretObj.StringN - 0.5F) * Spacing
+        Dim CY As Single = StringY(Item.FretObj.StringN, Spacing)
         Dim R As RectangleF = ViewRect(CX - D / 2, CY - D / 2, D, D)
         If StoreRects Then Item.Rect = Rectangle.Round(R)
 
