@@ -172,8 +172,9 @@ Public Class ctrlAutomatedFretboard
 #End Region
 
     Private Sub MsgHandler_MessageReceived(ByVal Msg As selviZo.MessageClasses.Messages) Handles MsgHandler.MessageReceived
-        ' If both stored IDs can still be found, the Changed events are raised again so listeners
-        ' refresh, and nothing else changes. Otherwise a replacement instrument and tuning is
+        ' If both stored IDs can still be found, the fretboard takes the instrument again (Setup
+        ' replaces the objects) and the Changed events are raised again so listeners refresh.
+        ' Otherwise a replacement instrument and tuning is
         ' taken from GetSafe_InstrumentAndTuning.
         If Msg = MessageClasses.Messages.Instrument_Changed Or Msg = MessageClasses.Messages.Tunning_Changed Then
             'Check to see if our Instrument and Tuning ID are still present within the collections,
@@ -183,6 +184,7 @@ Public Class ctrlAutomatedFretboard
             Dim Tuning As Instrument_Tuning_Class
 
             If NotesStuffModule.GetInstrument_ByID(Me.wSelectedInstrumentID, False) IsNot Nothing AndAlso NotesStuffModule.GetInstrumentTuning_ByID(Me.wSelectedTuningID, Me.wSelectedInstrumentID, False, False) IsNot Nothing Then
+                CtrlFretboard1.SetInstrument(NotesStuffModule.GetInstrument_ByID(Me.wSelectedInstrumentID, False))
                 RaiseEvent InstrumentChanged(Me.wSelectedInstrumentID)
                 RaiseEvent TuningChanged(Me.wSelectedTuningID)
                 Exit Sub
