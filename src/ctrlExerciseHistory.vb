@@ -350,13 +350,14 @@ Public Class ctrlExerciseHistory
                 i1 = h.ExerciseIndex
                 i2 = h.RunDay
                 If i1 <> -1 Then
-                    ' The first entry found for a cell becomes its accumulator: its ResultSum and
-                    ' ResultCount are reset here, and later entries for the same cell are folded
-                    ' in through Add.
+                    ' The first entry found for a cell becomes its accumulator: its ResultSum,
+                    ' ResultCount and RunTimeSum are reset here, and later entries for the same cell
+                    ' are folded in through Add.
                     If Avg(i1, i2) Is Nothing Then
                         Avg(i1, i2) = h
                         h.ResultSum = h.Result
                         h.ResultCount = 1
+                        h.RunTimeSum = h.RunTimeSecs
                     Else
                         Avg(i1, i2).Add(h)
 

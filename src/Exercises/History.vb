@@ -12,11 +12,12 @@ Public Class History_Class
     ''' </summary>
     <XmlIgnore()> Public ResultSum As Double
     <XmlIgnore()> Public ResultCount As Integer
+    <XmlIgnore()> Public RunTimeSum As Integer
 
     ReadOnly Property RunTimeMinutes() As String
         Get
-            ' 150 seconds gives "2.5 minutes", 125 gives "2.1 minutes".
-            Dim t As Double = RunTimeSecs / 60
+            ' The panel's daily total: 150 seconds gives "2.5 minutes", 125 gives "2.1 minutes".
+            Dim t As Double = RunTimeSum / 60
             Return Format(t, "##0.#") & " minutes"
         End Get
     End Property
@@ -46,13 +47,14 @@ Public Class History_Class
     End Property
 
     ''' <summary>
-    ''' RunDate must split on "/" into exactly three numeric parts, read as day, month and year;
-    ''' "14/3/2012" gives 14, 3 and 2012. Any other shape gives 0.
+    ''' RunDate must split on a non-digit separator (the culture's date separator) into exactly
+    ''' three numeric parts, read as day, month and year; "14/3/2012" or "14.3.2012" gives 14, 3
+    ''' and 2012. Any other shape gives 0.
     ''' </summary>
     Private Function util_GetDatePart(ByVal Index As Integer) As Integer
         Dim arr() As String
 
-        arr = Split(RunDate, "/")
+        arr = System.Text.RegularExpressions.Regex.Split(RunDate, "[^0-9]+")
         If arr.GetUpperBound(0) = 2 AndAlso IsNumeric(arr(Index - 1)) Then
             Return CInt(arr(Index - 1))
         Else
@@ -76,14 +78,13 @@ Public Class History_Class
     End Property
 
     ''' <summary>
-    ''' Folds another entry into this one as a running total; the caller seeds ResultSum and
-    ''' ResultCount first. RunTimeSecs is a saved field, so the total changes what this entry
-    ''' writes.
+    ''' Folds another entry into this one as a running total; the caller seeds ResultSum,
+    ''' ResultCount and RunTimeSum first.
     ''' </summary>
     Public Sub Add(ByVal obj As History_Class)
         ResultSum += obj.Result
         ResultCount += 1
-        RunTimeSecs += obj.RunTimeSecs
+        RunTimeSum += obj.RunTimeSecs
     End Sub
 End Class
 
