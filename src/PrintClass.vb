@@ -93,7 +93,7 @@ Public Class PrintClass
     End Sub
 
     Public Sub ClearAll()
-        ImageIndexCounter = 0
+        ImageIndexCounter = 1
         Body = ""
         SaveAndUpdateFile()
     End Sub
