@@ -636,6 +636,14 @@ Partial Public Class frmTabViewer
     End Sub
 
     Private Sub frmTabViewer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' A playing tab is stopped first; the close is queued and runs once Play() has returned.
+        If PlayingTab Then
+            PlaybackStatus = PlayBackStatusENUM.Stopped
+            e.Cancel = True
+            Timer1.Tag = "close"
+            Timer1.Enabled = True
+            Exit Sub
+        End If
         If Not wfrmFindReplace Is Nothing Then wfrmFindReplace.Close()
         SaveCurFileSettings()
         ' MIDI is freed only when the close is not cancelled, so a cancelled close leaves playback

@@ -82,7 +82,7 @@ Partial Public Class frmTabViewer
         RichTextBox1_PreviewKeyDown(Nothing, New System.Windows.Forms.PreviewKeyDownEventArgs(Keys.Y Or Keys.Control))
     End Sub
 
-    Private Sub btnCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCut.Click, CopyToolStripMenuItem.Click
+    Private Sub btnCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCut.Click, CutToolStripMenuItem.Click
         RichTextBox1_PreviewKeyDown(Nothing, New System.Windows.Forms.PreviewKeyDownEventArgs(Keys.X Or Keys.Control))
     End Sub
 
@@ -221,6 +221,8 @@ Partial Public Class frmTabViewer
                 SaveFile()
             Case "save as"
                 SaveFileAs()
+            Case "close"
+                Me.Close()
         End Select
     End Sub
 
@@ -363,7 +365,7 @@ Partial Public Class frmTabViewer
                 ' An instrument ID that no longer resolves falls back to the default instrument.
                 If wInstrument Is Nothing Then
                     wInstrument = GetInstrument_ByID(DefaultInstrumentID, False)
-                    wTuning = GetInstrumentTuning_ByID(wInstrument.LastTuningID, wSelectedInstrumentID, True, False)
+                    wTuning = GetInstrumentTuning_ByID(wInstrument.LastTuningID, wInstrument.ID, True, False)
                 End If
                 wSelectedInstrumentID = wInstrument.ID
                 wSelectedTuningID = wTuning.ID
