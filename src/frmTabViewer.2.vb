@@ -467,10 +467,8 @@ Partial Public Class frmTabViewer
 
 
                         If tmpr = "" Then Exit Select
-                        ' Pasted text is inserted as RTF, already coloured at the configured tab
-                        ' font size.
-                        Dim tmpT As String = TabFormatting.PaintText_RTF(tmpr, True, True, CStr((AppSettings.Global.TabFontSize)))
-                        RichTextBox1.SelectedRtf = tmpT
+                        ' Pasted text is inserted already coloured.
+                        util_InsertText(tmpr)
                     Case Keys.X
                         RichTextBox1.Cut()                          'Removing contents from my TextBox and putting them into clipboard.
                     Case Keys.Z
@@ -480,6 +478,21 @@ Partial Public Class frmTabViewer
                 End Select
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Inserts plain text at the caret and colours it as PaintText_RTF does. Under Mono,
+    ''' SelectedRtf puts each line after the first at the start of the next line, so it is not used.
+    ''' </summary>
+    Private Sub util_InsertText(ByVal Text As String)
+        Text = TextParser_Class.Util_FixLineBreaks(Text)
+        Dim InsertStart As Integer = RichTextBox1.SelectionStart
+        RichTextBox1.SelectedText = Text
+        For Each Spch As Special_CharList_Class In TabFormatting.GetSpecialChars_From_Line(Text)
+            RichTextBox1.Select(InsertStart + Spch.CharN - 1, Spch.Length)
+            RichTextBox1.SelectionColor = Spch.Color
+        Next
+        RichTextBox1.Select(InsertStart + Len(Text), 0)
     End Sub
 
     Private Sub RichTextBox1_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox1.SelectionChanged
@@ -677,6 +690,7 @@ Partial Public Class frmTabViewer
 
         CheckCurrentZoom()
         UpdateFormTitle()
+        HScrollBar1_Scroll(Nothing, Nothing)
 
         ' The flag is cleared before CheckBox1 is set, so that assignment is not treated as
         ' initialisation.

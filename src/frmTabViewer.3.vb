@@ -57,7 +57,7 @@ Partial Public Class frmTabViewer
             TextToParse = TextToParse & GetNoteCaption(wTuning.StringTuning(i), AccidentalsEnum.Flat) & "|" & StrDup(AppSettings.Global.TabLineDefaultLength, "-") & vbLf
         Next
 
-        ' Fretboard updates are held off while the RTF is inserted. The caret then returns to the
+        ' Fretboard updates are held off while the block is inserted. The caret then returns to the
         ' start of the new block.
         AllowFretboardUpdate = False
         ' The block goes right after the last known tab line. With no tab lines it goes at the
@@ -66,7 +66,7 @@ Partial Public Class frmTabViewer
             RichTextBox1.SelectionStart = FixBound(CurrentTabLines.Item(CurrentTabLines.Count - 1).RTFEndChar + 1, 0, RichTextBox1.TextLength)
         End If
         Dim NewOffSet As Integer = RichTextBox1.SelectionStart
-        RichTextBox1.SelectedRtf = PaintText_RTF(TextToParse, True, True, AppSettings.Global.TabFontSize)
+        util_InsertText(TextToParse)
         AllowFretboardUpdate = True
         RichTextBox1.Select(NewOffSet, 0)
     End Sub
@@ -522,6 +522,8 @@ Partial Public Class frmTabViewer
                 RichTextBox1.Select(RichTextBox1.SelectionStart, 1)
                 RichTextBox1.SelectedText = ""
             End If
+            ' TextChanged skips this edit, so the change is marked here.
+            FileChanged = True
         Catch ex As Exception
 
         End Try

@@ -86,6 +86,8 @@ Partial Public Class frmTabViewer
         ' back on.
         RichTextBox1.ZoomFactor = 1.0F
         RichTextBox1.Rtf = TextFormatted
+        ' Mono raises no TextChanged for Rtf, so the fretboard parser gets the text here.
+        FretBoard_TextParser.wText = RichTextBox1.Text
         RichTextBox1.Select(0, 0)
         AllowTextFormat = True
 
