@@ -84,6 +84,7 @@ Public Class frmMain
         Dim Banner As New frmJamPlayBanner
         Banner.MdiParent = Me
         Banner.Show()
+        Banner.Height = Me.ClientSize.Height - MenuStrip1.Height - TabsPanel.Height - 4
         Banner.Location = New Point(Me.ClientSize.Width - PictureBox1.Width - Banner.Width - 4, 0)
 
         disableSplash()
