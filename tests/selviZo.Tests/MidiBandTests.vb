@@ -12,7 +12,7 @@ Public Class MidiBandTests
 #Region "Helpers"
     Private Shared Function OpenBand() As frmMidiBand
         EnsureStarted()
-        If Global_MidiObj.SynthOBJ Is Nothing Then MainModule.InitAudio(0)
+        If Global_Synth Is Nothing Then InitAudio(0)
         If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
         Dim frm As New frmMidiBand
         frm.Show()
@@ -81,6 +81,55 @@ Public Class MidiBandTests
             Chords(frm)(i).Selected = (i = Index)
         Next
     End Sub
+
+''' <summary>
+    ''' Runs Action while a timer answers, in order, each modal window that opens (message boxes,
+    ''' file dialogs, the program's dialogs).
+    ''' </summary>
+    Private Shared Sub Answering(ByVal Action As Action, ByVal ParamArray Answers() As Action(Of Form))
+        Dim Pending As New Queue(Of Action(Of Form))(Answers)
+        Dim Last As Form = Nothing
+        Dim Since As Stopwatch = Stopwatch.StartNew()
+        Dim T As New Timer With {.Interval = 50}
+        AddHandler T.Tick, Sub()
+                               ' A window just answered may take a moment to go away.
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso (x IsNot Last OrElse Since.ElapsedMilliseconds > 500))
+                               If f Is Nothing OrElse Pending.Count = 0 Then Exit Sub
+                               Last = f
+                               Since.Restart()
+                               ' Answered after this tick returns, so a window the answer opens is answered too.
+                               Dim Answer As Action(Of Form) = Pending.Dequeue()
+                               f.BeginInvoke(New MethodInvoker(Sub() Answer(f)))
+                           End Sub
+        T.Start()
+        Try
+            Action()
+        Finally
+            T.Dispose()
+        End Try
+        Assert.Empty(Pending)
+    End Sub
+
+    Private Shared Function Controls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Controls(x)))
+    End Function
+
+    ''' <summary>
+    ''' Clicks the button with this caption ("Yes", "OK"...).
+    ''' </summary>
+    Private Shared Function Press(ByVal Caption As String) As Action(Of Form)
+        Return Sub(f) Controls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Caption).PerformClick()
+    End Function
+
+    ''' <summary>
+    ''' Types a path in a file dialog and saves.
+    ''' </summary>
+    Private Shared Function SaveAs(ByVal FilePath As String) As Action(Of Form)
+        Return Sub(f)
+                   Controls(f).OfType(Of ComboBox).First(Function(x) x.Parent Is f AndAlso x.DropDownStyle = ComboBoxStyle.DropDown).Text = FilePath
+                   Press("Save")(f)
+               End Sub
+    End Function
 
     Private Shared Function TempFile(ByVal Name As String) As String
         Return IO.Path.Combine(IO.Path.GetTempPath(), "selviZo.MidiBandTests." & Process.GetCurrentProcess().Id & "." & Name)
@@ -271,17 +320,16 @@ Public Class MidiBandTests
             frm.btnRedo.PerformClick()
             Assert.Equal(Edited, Editor.GetXMLString())
 
-            ' Save as: the dialog gives the bare name, and the editor writes the file under it.
-            Using Dlg As New frmSavePatternDialog
-                Dlg.ConfirmOverWrite = True
-                Dlg.Show()
-                Assert.Contains("Rock 2", Dlg.ListBox1.Items.Cast(Of Object).Select(Function(x) x.ToString))
-                Dlg.TextBox1.Text = " " & NewName & " "
-                Dlg.OK_Button.PerformClick()
-                Assert.Equal(DialogResult.OK, Dlg.DialogResult)
-                Editor.DefaultName = Dlg.FileName
-            End Using
-            Editor.ToolStripSplitButton4.PerformButtonClick()
+            ' Save as: an existing name is only taken after a Yes; the editor writes the file under
+            ' the bare name the dialog gives.
+            Dim PickName = Function(Name As String) Sub(f As Form)
+                                                        CType(f, frmSavePatternDialog).TextBox1.Text = Name
+                                                        CType(f, frmSavePatternDialog).OK_Button.PerformClick()
+                                                    End Sub
+            Dim RockBefore As String = IO.File.ReadAllText(PatternPath("Rock 2"))
+            Answering(Sub() CallPrivate(Editor, "mnuSaveAs_Click", Nothing, EventArgs.Empty), PickName("Rock 2"), Press("No"), Press("Cancel"))
+            Assert.Equal(RockBefore, IO.File.ReadAllText(PatternPath("Rock 2")))
+            Answering(Sub() CallPrivate(Editor, "mnuSaveAs_Click", Nothing, EventArgs.Empty), PickName(" " & NewName & " "))
             Assert.Contains(NewName, frm.ListBox2.Items.Cast(Of Object).Select(Function(x) x.ToString))
             Assert.Equal(Hits(ReadPattern(Edited)), Hits(ReadPattern(IO.File.ReadAllText(PatternPath(NewName)))))
         Finally
@@ -291,27 +339,51 @@ Public Class MidiBandTests
     End Sub
 
     <Fact>
-    Public Sub ExportWritesTheSongToAMidiFileWithRepeatsAndCountIn()
-        Dim FilePath As String = TempFile("song.mid")
+    Public Sub SaveAsExportsTheSongToMidiAndAudioWithRepeatsAndCountIn()
+        Dim MidiPath As String = TempFile("song.mid")
+        Dim AudioPath As String = TempFile("song.wma")
         Dim frm = OpenBand()
         Try
             AddChords(frm, "0:Major", "7:Major")
-            Using Status As New frmExportStatus
-                Status.Show()
-                Status.MBPlayer = frm.Player
-                Assert.True(frm.Player.ExportToMidi(FilePath, True, 2))
-                Assert.Equal(100, Status.ProgressBar1.Value)
-            End Using
-            Dim Notes As List(Of String) = MidiNoteOns(FilePath)
+            ' The status window's bar, read at each progress step the player reports.
+            Dim Progress As New List(Of Integer)
+            AddHandler frm.Player.Export_UpdateStatus, Sub(Percent As Integer) Progress.AddRange(Application.OpenForms.OfType(Of frmExportStatus).Select(Function(x) x.ProgressBar1.Value))
+            Dim Options = Sub(f As Form)
+                              Dim Dlg As frmExportDialog = CType(f, frmExportDialog)
+                              Dlg.ComboBox1.SelectedIndex = 1
+                              Dlg.CheckBox1.Checked = True
+                              Dlg.OK_Button.PerformClick()
+                          End Sub
+            frm.SaveFileDialog1.FilterIndex = 3
+            Answering(Sub() frm.btnSaveAs.PerformClick(), SaveAs(MidiPath), Options, Press("OK"))
+            Assert.Equal(2, Project(frm).Export_RepeatN)
+            Assert.True(frm.Enabled)
+
+            Dim Notes As List(Of String) = MidiNoteOns(MidiPath)
             ' Count-in: four clicks on the percussion channel, then the song (8 beats) twice.
             Assert.Equal({"9:37@0", "9:37@1", "9:37@2", "9:37@3"}, Notes.Where(Function(n) n.StartsWith("9:37@")).ToArray())
             ' Bass (channel 1) on the "Rock 2" kicks (beats 0 and 2 of each bar), root C2 then G1.
             Assert.Equal({"1:36@4", "1:36@6", "1:31@8", "1:31@10", "1:36@12", "1:36@14", "1:31@16", "1:31@18"}, Notes.Where(Function(n) n.StartsWith("1:")).ToArray())
-            Assert.Equal(2 * 3 * 2, Notes.Where(Function(n) n.StartsWith("2:")).Count())
-            Assert.Equal(2 * 2 * 4, Notes.Where(Function(n) n.StartsWith("9:42@")).Count() / 2)
+            ' Guitar (channel 2) strums the chords' notes: C E G, then G B D, and again.
+            Dim GuitarClasses = Function(FromBeat As Double) Notes.Where(Function(n) n.StartsWith("2:")).Select(Function(n) n.Substring(2).Split("@"c)).Where(Function(p) CDbl(p(1)) >= FromBeat AndAlso CDbl(p(1)) < FromBeat + 4).Select(Function(p) CInt(p(0)) Mod 12).Distinct().OrderBy(Function(x) x).ToArray()
+            Assert.Equal({0, 4, 7}, GuitarClasses(4))
+            Assert.Equal({2, 7, 11}, GuitarClasses(8))
+            Assert.Equal({0, 4, 7}, GuitarClasses(12))
+            Assert.Equal(2 * 2 * 4 * 2, Notes.Where(Function(n) n.StartsWith("9:42@")).Count())
+
+            ' The audio route: 2 x 8 beats at 100 BPM after a 4-beat count-in, 12 s of sound at least.
+            frm.SaveFileDialog1.FilterIndex = 2
+            Answering(Sub() frm.btnSaveAs.PerformClick(), SaveAs(AudioPath), Options, Press("OK"))
+            Dim Samples() As Byte = IO.File.ReadAllBytes(AudioPath)
+            Assert.InRange(Samples.Length, 44100 * 4 * 12, 44100 * 4 * 30)
+            Dim Loudest = Function(FromSec As Double) Enumerable.Range(0, 44100).Max(Function(i) Math.Abs(CInt(BitConverter.ToInt16(Samples, 44 + CInt(FromSec * 44100 + i) * 4))))
+            Assert.True(Loudest(0) > 100)
+            Assert.True(Loudest(8) > 100)
+            Assert.True(Progress.Max() >= 50)
         Finally
             CloseBand(frm)
-            IO.File.Delete(FilePath)
+            IO.File.Delete(MidiPath)
+            IO.File.Delete(AudioPath)
         End Try
     End Sub
 
