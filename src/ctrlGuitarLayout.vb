@@ -99,6 +99,8 @@ Partial Public Class ctrlGuitarLayout
         End If
         Dim x As Integer
         Dim y As Integer
+        ' An instrument without its own visual setup (as on the first run) uses the default one.
+        Dim VisualSetup As Instrument_VisualSetup_Class = If(wInstrument.VisualSetup, DefaultVisualSetupOBJ)
         For x = 1 To wInstrument.TotalFretsN
             If x = 1 Then
                 'Draw a thick one for the nut
@@ -111,11 +113,11 @@ Partial Public Class ctrlGuitarLayout
                 G.DrawLine(Pens.LightGray, XPos, 0, XPos, YOffset)
             End If
 
-            If wInstrument.VisualSetup.Marks Is Nothing = False Then
+            If VisualSetup.Marks Is Nothing = False Then
                 ' Marks is indexed by fret number 1 to TotalFretsN, so it needs at least
                 ' TotalFretsN + 1 entries.
-                If wInstrument.VisualSetup.Marks(x) <> FretboardMarks_Enum.None Then
-                    Select Case wInstrument.VisualSetup.Marks(x)
+                If VisualSetup.Marks(x) <> FretboardMarks_Enum.None Then
+                    Select Case VisualSetup.Marks(x)
                         ' With height 135, the two dots sit at CInt(135 / 1.5) = 90 and 135 \ 3 =
                         ' 45.
                         Case FretboardMarks_Enum.DoubleMark
