@@ -250,7 +250,8 @@ Public Class ExerciseTests
 
         Settings.AppSettings.SaveAppSettings()
         ExModule.History.Clear()
-        Settings.AppSettings.LoadAppSettings()
+        ' Read back as the start's LoadAppSettings reads it (the rest of the settings stay as they are).
+        util_Class.DeSerializeOBJ_FromFile(util_Class.GetPath(Global.selviZo.My.MySettings.Default.SettingsPath, "ExHistory.xml"), ExModule.History)
 
         Using Mgr As New frmExManager
             Mgr.Show()
