@@ -27,7 +27,9 @@ Public Class PrintClass
             ' Callers save the picture here before calling AddPicture, which points its img tag at
             ' the same index and then advances it. With the counter at 1, this is image1.png, and
             ' the next picture becomes image2.png.
-            Return workPath & "\image" & ImageIndexCounter & ".png"
+            ' Joined with the system separator: GDI+ writes this file and the browser reads the
+            ' page, and neither maps "\" on Linux.
+            Return Path.Combine(workPath, "image" & ImageIndexCounter & ".png")
         End Get
     End Property
 
@@ -35,7 +37,7 @@ Public Class PrintClass
         workPath = My.Computer.FileSystem.SpecialDirectories.Temp
         Dim i As Integer
         For i = 0 To 10000
-            Dim NewWorkPath As String = workPath + "\gab_print_" + CStr(i)
+            Dim NewWorkPath As String = Path.Combine(workPath, "gab_print_" + CStr(i))
             If Not Directory.Exists(NewWorkPath) Then
                 workPath = NewWorkPath
                 Exit For
@@ -78,7 +80,7 @@ Public Class PrintClass
     End Sub
 
     Private Sub SaveAndUpdateFile()
-        Dim HtmlPath As String = workPath + "\index.html"
+        Dim HtmlPath As String = Path.Combine(workPath, "index.html")
 
         Try
             File.WriteAllText(HtmlPath, Replace(Head, "PageTitle", Title) + Me.Body + Me.Closure)
