@@ -27,7 +27,7 @@ Public Class frmHelp
     ''' The window is not shown.
     ''' </summary>
     Public Sub AutoShowTopic(ByVal file As String)
-        If Me.CheckBox1.Enabled Then
+        If Me.CheckBox1.Checked Then
             Me.Timer1.Enabled = True
             LastUrl = "file://" & util_Class.GetPath(My.Settings.HelpPath & MultiLNG_Class.GetCaption("help.extension", "", "", "", "", ""), file & ".htm")
         End If
