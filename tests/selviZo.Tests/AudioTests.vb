@@ -26,29 +26,39 @@ Public Class AudioTests
         Return FilePath
     End Function
 
-    Private Shared Sub StartAudio()
+    ''' <summary>
+    ''' Audio as at program start, with a fresh channel table (InitAudio adds the string channel
+    ''' to it), after unloading the audio another test left running. Then Action, then unloading.
+    ''' The environment variable names the device file while the audio runs.
+    ''' </summary>
+    Private Shared Sub WithAudio(ByVal Variable As String, ByVal DeviceFile As String, ByVal Action As Action)
+        Dim OldValue As String = Environment.GetEnvironmentVariable(Variable)
         EnsureStarted()
-        ' A fresh channel table, as at program start: InitAudio adds the string channel to it.
-        Global_MidiObj = New Midi_Class
-        InitAudio(0)
+        If Global_Synth IsNot Nothing Then UnloadAudio()
+        Environment.SetEnvironmentVariable(Variable, DeviceFile)
+        Try
+            Global_MidiObj = New Midi_Class
+            InitAudio(0)
+            Action()
+        Finally
+            UnloadAudio()
+            Global_Synth = Nothing
+            Environment.SetEnvironmentVariable(Variable, OldValue)
+        End Try
     End Sub
 
     <Fact>
     Public Sub InitAudioOpensTheOutputDeviceAndUnloadAudioFreesIt()
         Dim OutWav As String = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", OutWav)
         Dim Info As BASSMain.BASS_DEVICEINFO
-        Try
-            StartAudio()
-            Assert.True(selviZo.Settings.AppSettings.Audio.BassAvailable)
-            Assert.True(Global_MidiObj.UseCustomSynth)
-            BASSMain.BASS_GetDeviceInfo(1, Info)
-            Assert.Equal(4, Info.flags And 4)
-            Thread.Sleep(300)
-        Finally
-            UnloadAudio()
-            Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
-        End Try
+        WithAudio("SELVIZO_AUDIO_OUT", OutWav,
+                  Sub()
+                      Assert.True(selviZo.Settings.AppSettings.Audio.BassAvailable)
+                      Assert.True(Global_MidiObj.UseCustomSynth)
+                      BASSMain.BASS_GetDeviceInfo(1, Info)
+                      Assert.Equal(4, Info.flags And 4)
+                      Thread.Sleep(300)
+                  End Sub)
         BASSMain.BASS_GetDeviceInfo(1, Info)
         Assert.Equal(0, Info.flags And 4)
         ' The device ran in real time and its file header was completed when it was freed.
@@ -59,70 +69,67 @@ Public Class AudioTests
 
     <Fact>
     Public Sub AudioInputReportsTheTonesOfTheRecordingDevice()
-        Environment.SetEnvironmentVariable("SELVIZO_MIC_WAV", MakeToneWav(220, 330))
         Dim Input As New AudioInputClass
         Dim Heard As New List(Of Double)
-        Try
-            StartAudio()
-            Assert.True(Input.StartInput(AudioInputClass.AudioInput_Mode.FrecDetection))
-            Dim EndTime As Date = Now.AddSeconds(2)
-            Do While Now < EndTime
-                Dim Freq As Double, Avg As Integer
-                Input.WaitForNewInput()
-                Input.GetInput_FrecAndAvg(Freq, Avg)
-                Heard.Add(Freq)
-            Loop
-        Finally
-            Input.CloseInput()
-            UnloadAudio()
-            Environment.SetEnvironmentVariable("SELVIZO_MIC_WAV", Nothing)
-        End Try
+        WithAudio("SELVIZO_MIC_WAV", MakeToneWav(220, 330),
+                  Sub()
+                      Try
+                          Assert.True(Input.StartInput(AudioInputClass.AudioInput_Mode.FrecDetection))
+                          Dim EndTime As Date = Now.AddSeconds(2)
+                          Do While Now < EndTime
+                              Dim Freq As Double, Avg As Integer
+                              Input.WaitForNewInput()
+                              Input.GetInput_FrecAndAvg(Freq, Avg)
+                              Heard.Add(Freq)
+                          Loop
+                      Finally
+                          Input.CloseInput()
+                      End Try
+                  End Sub)
         Assert.Contains(Heard, Function(f) Math.Abs(f - 220) < 4)
         Assert.Contains(Heard, Function(f) Math.Abs(f - 330) < 6)
     End Sub
 
     <Fact>
     Public Sub AudioInputSetupListsTheDevicesAndDrawsTheSpectrum()
-        Environment.SetEnvironmentVariable("SELVIZO_MIC_WAV", MakeToneWav(220))
         Dim frm As New frmAudioInputSetup
-        Try
-            StartAudio()
-            frm.Show()
-            Assert.Equal(New String() {"Default", "WAV file input"}, frm.ListBox1.Items.Cast(Of String).ToArray)
-            Dim EndTime As Date = Now.AddSeconds(1)
-            Do While Now < EndTime
-                Application.DoEvents()
-                Thread.Sleep(10)
-            Loop
-            ' Gray covers the panel above the level of each frequency; the tone leaves the
-            ' red-to-yellow bar showing below its level.
-            Using Bmp As New Bitmap(frm.Panel1.Width, frm.Panel1.Height)
-                frm.Panel1.DrawToBitmap(Bmp, New Rectangle(0, 0, Bmp.Width, Bmp.Height))
-                Dim Bars As Integer = Enumerable.Range(0, Bmp.Width).Count(Function(x) Bmp.GetPixel(x, Bmp.Height \ 2).ToArgb <> Color.Gray.ToArgb)
-                Assert.InRange(Bars, 1, Bmp.Width \ 10)
-            End Using
-        Finally
-            frm.Close()
-            UnloadAudio()
-            Environment.SetEnvironmentVariable("SELVIZO_MIC_WAV", Nothing)
-        End Try
+        WithAudio("SELVIZO_MIC_WAV", MakeToneWav(220),
+                  Sub()
+                      Try
+                          frm.Show()
+                          Assert.Equal(New String() {"Default", "WAV file input"}, frm.ListBox1.Items.Cast(Of String).ToArray)
+                          Dim EndTime As Date = Now.AddSeconds(1)
+                          Do While Now < EndTime
+                              Application.DoEvents()
+                              Thread.Sleep(10)
+                          Loop
+                          ' Gray covers the panel above the level of each frequency; the tone
+                          ' leaves the red-to-yellow bar showing below its level.
+                          Using Bmp As New Bitmap(frm.Panel1.Width, frm.Panel1.Height)
+                              frm.Panel1.DrawToBitmap(Bmp, New Rectangle(0, 0, Bmp.Width, Bmp.Height))
+                              Dim Bars As Integer = Enumerable.Range(0, Bmp.Width).Count(Function(x) Bmp.GetPixel(x, Bmp.Height \ 2).ToArgb <> Color.Gray.ToArgb)
+                              Assert.InRange(Bars, 1, Bmp.Width \ 10)
+                          End Using
+                      Finally
+                          frm.Close()
+                      End Try
+                  End Sub)
     End Sub
 
     <Fact>
     Public Sub UseDxMidiSendsTheNotesToTheMidiDevice()
         Dim MidiLog As String = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("SELVIZO_MIDI_OUT", MidiLog)
         selviZo.Settings.AppSettings.Audio.UseDxMidi = True
         Try
-            StartAudio()
-            Assert.True(Global_MidiObj.UseDXMidi)
-            Assert.Equal(0, Global_DxMidi.ActivatedDevice)
-            Global_MidiObj.msgNoteOn(Midi_Class.PianoChannelID, 60, 100)
-            Global_MidiObj.msgNoteOff(Midi_Class.PianoChannelID, 60)
+            WithAudio("SELVIZO_MIDI_OUT", MidiLog,
+                      Sub()
+                          Assert.True(Global_MidiObj.UseDXMidi)
+                          Assert.Equal(0, Global_DxMidi.ActivatedDevice)
+                          Global_MidiObj.msgNoteOn(Midi_Class.PianoChannelID, 60, 100)
+                          Global_MidiObj.msgNoteOff(Midi_Class.PianoChannelID, 60)
+                      End Sub)
         Finally
-            UnloadAudio()
             selviZo.Settings.AppSettings.Audio.UseDxMidi = False
-            Environment.SetEnvironmentVariable("SELVIZO_MIDI_OUT", Nothing)
         End Try
         Dim Messages() As String = File.ReadAllLines(MidiLog).Select(Function(l) l.Substring(l.IndexOf(" "c) + 1)).ToArray
         Assert.Contains("C0 00", Messages)
