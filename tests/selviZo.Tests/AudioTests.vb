@@ -27,14 +27,16 @@ Public Class AudioTests
     End Function
 
     ''' <summary>
-    ''' Audio as at program start, with a fresh channel table (InitAudio adds the string channel
-    ''' to it), after unloading the audio another test left running. Then Action, then unloading.
-    ''' The environment variable names the device file while the audio runs.
+    ''' Audio as at program start (a fresh channel table, to which InitAudio adds the string
+    ''' channel), with the environment variable naming the device file, while Action runs. The
+    ''' audio another test left running is unloaded first and started again afterwards.
     ''' </summary>
     Private Shared Sub WithAudio(ByVal Variable As String, ByVal DeviceFile As String, ByVal Action As Action)
         Dim OldValue As String = Environment.GetEnvironmentVariable(Variable)
+        Dim OldMidiObj As Midi_Class = Global_MidiObj
+        Dim WasRunning As Boolean = Global_Synth IsNot Nothing
         EnsureStarted()
-        If Global_Synth IsNot Nothing Then UnloadAudio()
+        If WasRunning Then UnloadAudio()
         Environment.SetEnvironmentVariable(Variable, DeviceFile)
         Try
             Global_MidiObj = New Midi_Class
@@ -42,25 +44,32 @@ Public Class AudioTests
             Action()
         Finally
             UnloadAudio()
-            Global_Synth = Nothing
             Environment.SetEnvironmentVariable(Variable, OldValue)
+            If WasRunning Then
+                Global_MidiObj = New Midi_Class
+                InitAudio(0)
+            Else
+                Global_Synth = Nothing
+                Global_MidiObj = OldMidiObj
+            End If
         End Try
     End Sub
 
     <Fact>
     Public Sub InitAudioOpensTheOutputDeviceAndUnloadAudioFreesIt()
         Dim OutWav As String = Path.GetTempFileName()
-        Dim Info As BASSMain.BASS_DEVICEINFO
         WithAudio("SELVIZO_AUDIO_OUT", OutWav,
                   Sub()
+                      Dim Info As BASSMain.BASS_DEVICEINFO
                       Assert.True(selviZo.Settings.AppSettings.Audio.BassAvailable)
                       Assert.True(Global_MidiObj.UseCustomSynth)
                       BASSMain.BASS_GetDeviceInfo(1, Info)
                       Assert.Equal(4, Info.flags And 4)
                       Thread.Sleep(300)
+                      UnloadAudio()
+                      BASSMain.BASS_GetDeviceInfo(1, Info)
+                      Assert.Equal(0, Info.flags And 4)
                   End Sub)
-        BASSMain.BASS_GetDeviceInfo(1, Info)
-        Assert.Equal(0, Info.flags And 4)
         ' The device ran in real time and its file header was completed when it was freed.
         Dim Bytes() As Byte = File.ReadAllBytes(OutWav)
         Assert.True(Bytes.Length > 44 + 4 * 44100 \ 10)
