@@ -247,7 +247,10 @@ Public Class ctrlFretboard
                 Using G As Graphics = Graphics.FromImage(Bmp)
                     DrawFretboard(G, Width, Height, 0, Mode = SaveToBitmap_Options_Enum.WhiteBackground, False)
                 End Using
-                Bmp.Save(FilePath, Imaging.ImageFormat.Png)
+                ' Through a stream, so that the path is opened as every other file of the program.
+                Using File As New IO.FileStream(FilePath, IO.FileMode.Create)
+                    Bmp.Save(File, Imaging.ImageFormat.Png)
+                End Using
             End Using
         Catch ex As Exception
             Return False

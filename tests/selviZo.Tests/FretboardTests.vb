@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Drawing
 Imports selviZo.PrivateTypes
 
 ''' <summary>
@@ -139,11 +140,12 @@ Public Class FretboardTests
         Using Frm As New frmRefChords
             ShowForm(Frm)
             Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
-            Dim FilePath As String = IO.Path.Combine(IO.Path.GetTempPath(), "selviZo.Tests.fretboard." & Process.GetCurrentProcess().Id & ".png")
+            ' The file the print button writes (a path joined with "\").
+            Dim FilePath As String = MainModule.PrintObj.PictureFilePath
             For Each Mode As ctrlFretboard.SaveToBitmap_Options_Enum In {ctrlFretboard.SaveToBitmap_Options_Enum.Default, ctrlFretboard.SaveToBitmap_Options_Enum.WhiteBackground}
                 Dim W, H As Integer
                 Assert.True(Board.SaveToBitmap(FilePath, Mode, W, H))
-                Using Png As New Bitmap(FilePath)
+                Using File As New IO.FileStream(FilePath, IO.FileMode.Open), Png As New Bitmap(File)
                     Assert.Equal(New Size(W, H), Png.Size)
                     ' The whole neck, not just the part in view.
                     Assert.True(W > Board.Width)
