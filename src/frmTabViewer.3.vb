@@ -57,7 +57,7 @@ Partial Public Class frmTabViewer
             TextToParse = TextToParse & GetNoteCaption(wTuning.StringTuning(i), AccidentalsEnum.Flat) & "|" & StrDup(AppSettings.Global.TabLineDefaultLength, "-") & vbLf
         Next
 
-        ' Fretboard updates are held off while the RTF is inserted. The caret then returns to the
+        ' Fretboard updates are held off while the block is inserted. The caret then returns to the
         ' start of the new block.
         AllowFretboardUpdate = False
         ' The block goes right after the last known tab line. With no tab lines it goes at the
@@ -66,7 +66,7 @@ Partial Public Class frmTabViewer
             RichTextBox1.SelectionStart = FixBound(CurrentTabLines.Item(CurrentTabLines.Count - 1).RTFEndChar + 1, 0, RichTextBox1.TextLength)
         End If
         Dim NewOffSet As Integer = RichTextBox1.SelectionStart
-        RichTextBox1.SelectedRtf = PaintText_RTF(TextToParse, True, True, AppSettings.Global.TabFontSize)
+        util_InsertText(TextToParse)
         AllowFretboardUpdate = True
         RichTextBox1.Select(NewOffSet, 0)
     End Sub
@@ -82,7 +82,7 @@ Partial Public Class frmTabViewer
         RichTextBox1_PreviewKeyDown(Nothing, New System.Windows.Forms.PreviewKeyDownEventArgs(Keys.Y Or Keys.Control))
     End Sub
 
-    Private Sub btnCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCut.Click, CopyToolStripMenuItem.Click
+    Private Sub btnCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCut.Click, CutToolStripMenuItem.Click
         RichTextBox1_PreviewKeyDown(Nothing, New System.Windows.Forms.PreviewKeyDownEventArgs(Keys.X Or Keys.Control))
     End Sub
 
@@ -221,6 +221,8 @@ Partial Public Class frmTabViewer
                 SaveFile()
             Case "save as"
                 SaveFileAs()
+            Case "close"
+                Me.Close()
         End Select
     End Sub
 
@@ -363,7 +365,7 @@ Partial Public Class frmTabViewer
                 ' An instrument ID that no longer resolves falls back to the default instrument.
                 If wInstrument Is Nothing Then
                     wInstrument = GetInstrument_ByID(DefaultInstrumentID, False)
-                    wTuning = GetInstrumentTuning_ByID(wInstrument.LastTuningID, wSelectedInstrumentID, True, False)
+                    wTuning = GetInstrumentTuning_ByID(wInstrument.LastTuningID, wInstrument.ID, True, False)
                 End If
                 wSelectedInstrumentID = wInstrument.ID
                 wSelectedTuningID = wTuning.ID
@@ -520,6 +522,8 @@ Partial Public Class frmTabViewer
                 RichTextBox1.Select(RichTextBox1.SelectionStart, 1)
                 RichTextBox1.SelectedText = ""
             End If
+            ' TextChanged skips this edit, so the change is marked here.
+            FileChanged = True
         Catch ex As Exception
 
         End Try
