@@ -9,6 +9,7 @@ Public Class FretboardTests
 
     Private Shared Sub ShowForm(ByVal Frm As Form)
         EnsureStarted()
+        If Global_Synth Is Nothing Then InitAudio(0)
         If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
         Frm.Show()
         Application.DoEvents()
@@ -34,17 +35,19 @@ Public Class FretboardTests
         Return New Point(R.X + R.Width \ 2, R.Y + R.Height \ 2)
     End Function
 
-    ' Answers the next message box the window shows.
-    Private Shared Sub AnswerNextMsgBox(ByVal Answer As DialogResult)
-        Dim T As New Timer With {.Interval = 50}
-        AddHandler T.Tick, Sub()
-                               Dim Box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal)
-                               If Box IsNot Nothing Then
-                                   T.Stop()
-                                   Box.DialogResult = Answer
-                               End If
-                           End Sub
-        T.Start()
+    ' Runs Action, answering the message box it shows.
+    Private Shared Sub Answering(ByVal Answer As DialogResult, ByVal Action As Action)
+        Using T As New Timer With {.Interval = 50}
+            AddHandler T.Tick, Sub()
+                                   Dim Box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal)
+                                   If Box IsNot Nothing Then
+                                       T.Stop()
+                                       Box.DialogResult = Answer
+                                   End If
+                               End Sub
+            T.Start()
+            Action()
+        End Using
     End Sub
 
     Private Shared Function NewGuitarBoard() As ctrlFretboard
@@ -87,14 +90,12 @@ Public Class FretboardTests
             ' C major on the B string: C at fret 1, D at fret 3, so fret 2 (C#) between them is empty.
             Dim OnFret1 = Board.ItemList.First(Function(I) I.FretObj.StringN = 2 AndAlso I.FretObj.FretN = 1)
             Dim OnFret3 = Board.ItemList.First(Function(I) I.FretObj.StringN = 2 AndAlso I.FretObj.FretN = 3)
-            AnswerNextMsgBox(DialogResult.Yes)
-            Click(Board, New Point((Center(OnFret1.Rect).X + Center(OnFret3.Rect).X) \ 2, Center(OnFret1.Rect).Y))
+            Answering(DialogResult.Yes, Sub() Click(Board, New Point((Center(OnFret1.Rect).X + Center(OnFret3.Rect).X) \ 2, Center(OnFret1.Rect).Y)))
             Assert.Contains(Board.ItemList, Function(I) I.FretObj.NoteN = NotesEnum.Db AndAlso I.Colors Is ctrlFretboard_Item_Colors.NewItemColor)
             Assert.DoesNotContain(Board.FretObjList, Function(F) F.NoteN = NotesEnum.Db)
 
             Render(Board)
-            AnswerNextMsgBox(DialogResult.Yes)
-            Click(Board, Center(OnFret3.Rect), MouseButtons.Right)
+            Answering(DialogResult.Yes, Sub() Click(Board, Center(OnFret3.Rect), MouseButtons.Right))
             Assert.DoesNotContain(Board.ItemList, Function(I) I.FretObj.NoteN = NotesEnum.D)
         End Using
     End Sub
