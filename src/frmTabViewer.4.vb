@@ -87,6 +87,9 @@ Partial Public Class frmTabViewer
         HelpToolStripMenuItem.Text = MultiLNG_Class.GetCaption("frmTabViewer.HelpToolStripMenuItem.Text", "Help", "", "", "", "")
         ' A key without a control part sets the form's own title bar text.
         Text = MultiLNG_Class.GetCaption("frmTabViewer.Text", "Tab Editor", "", "", "", "")
+        ' Mono raises TextChanged for the empty caption of RichTextBox1, so the new text starts
+        ' unchanged here.
+        FileChanged = False
     End Sub
 
     ''' <summary>

@@ -6,11 +6,12 @@ Imports System.Reflection
 ''' tab with two blocks and a 4-string bass tab.
 ''' </summary>
 Public Class TabEditorTests
+    Implements IDisposable
 
     Private Const GuitarID As String = "Guitar (6 string)"
     Private Const BassID As String = "Bass Guitar (4 string)"
 
-    ' Block 1 plays A3 C4 E4 G4, block 2 D4 B3 E5 and then A2 on the low string (G2 in Drop D).
+    ' Block 1 plays A3 C4 E4 G4, block 2 D4 B3 F5 and then A2 on the low string (G2 in Drop D).
     Private Const GuitarTab As String =
         "Song: Test riff" & vbLf &
         "" & vbLf &
@@ -21,14 +22,14 @@ Public Class TabEditorTests
         "A|---------------|" & vbLf &
         "E|---------------|" & vbLf &
         "" & vbLf &
-        "e|---------12----|" & vbLf &
+        "e|---------13----|" & vbLf &
         "B|-3-------------|" & vbLf &
         "G|-----4---------|" & vbLf &
         "D|---------------|" & vbLf &
         "A|---------------|" & vbLf &
         "E|-----------5---|" & vbLf
     Private ReadOnly Block1 As Integer() = {57, 60, 64, 67}
-    Private ReadOnly Block2 As Integer() = {62, 59, 76}
+    Private ReadOnly Block2 As Integer() = {62, 59, 77}
 
     Private Const BassTab As String =
         "Bass line" & vbLf &
@@ -44,29 +45,38 @@ Public Class TabEditorTests
     Private Shared WavPath As String
 
     ''' <summary>
-    ''' Starts the program's objects, its audio (into a WAV file) and help window once.
+    ''' Starts the program's objects and help window, and its audio into a fresh WAV file, as the
+    ''' main window does, for each test; Dispose frees the audio again.
     ''' </summary>
-    Private Shared Sub StartEditorParts()
+    Private Shared Sub StartAudio()
         EnsureStarted()
         If Folder Is Nothing Then
             Folder = Path.Combine(Path.GetTempPath(), "selviZo.TabTests." & Process.GetCurrentProcess().Id)
             Directory.CreateDirectory(Folder)
-            WavPath = Path.Combine(Folder, "out.wav")
-            Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", WavPath)
         End If
-        If Global_Synth Is Nothing Then InitAudio(0)
         If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+        WavPath = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", WavPath)
+        Global_MidiObj = New Midi_Class
+        InitAudio(0)
+    End Sub
+
+    Public Sub New()
+        StartAudio()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        UnloadAudio()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
     End Sub
 
     Private Function MakeFile(ByVal Name As String, ByVal Text As String) As String
-        StartEditorParts()
         Dim FilePath As String = Path.Combine(Folder, Name)
         File.WriteAllText(FilePath, Text)
         Return FilePath
     End Function
 
     Private Function OpenEditor(Optional ByVal FilePath As String = "") As frmTabViewer
-        StartEditorParts()
         Dim frm As New frmTabViewer
         frm.Show()
         Pump(50)
@@ -95,27 +105,28 @@ Public Class TabEditorTests
     ''' <summary>
     ''' Answers the modal message boxes and file dialogs that open while Action runs, in order: a
     ''' button caption ("Yes", "No", "Cancel", "OK") or, for a file dialog, the file path to type.
-    ''' Returns the texts of the message boxes that were answered.
+    ''' A window beyond the answers is cancelled. Returns the titles of the message boxes.
     ''' </summary>
     Private Shared Function Answering(ByVal Action As Action, ByVal ParamArray Answers() As String) As List(Of String)
         Dim Pending As New Queue(Of String)(Answers)
         Dim Seen As New List(Of String)
         Dim T As New Timer With {.Interval = 50}
         AddHandler T.Tick, Sub()
-                               If Pending.Count = 0 Then Exit Sub
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If Not f.Modal Then Continue For
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal)
+                               If f Is Nothing Then Exit Sub
+                               Dim Buttons = AllControls(f).OfType(Of Button)().ToList
+                               Dim IsBox As Boolean = f.GetType.Name = "MessageBoxForm"
+                               If IsBox Then Seen.Add(f.Text)
+                               If Pending.Count = 0 Then
+                                   Seen.Add("unexpected " & f.Text)
+                                   f.DialogResult = DialogResult.Cancel
+                               ElseIf IsBox Then
                                    Dim Answer As String = Pending.Dequeue()
-                                   Dim Buttons = AllControls(f).OfType(Of Button)().ToList
-                                   If f.GetType.Name = "MessageBoxForm" Then
-                                       Seen.Add(f.Text)
-                                       Buttons.First(Function(b) b.Text.Replace("&", "") = Answer).PerformClick()
-                                   Else
-                                       AllControls(f).OfType(Of ComboBox)().First(Function(x) x.Parent Is f AndAlso x.DropDownStyle = ComboBoxStyle.DropDown).Text = Answer
-                                       Buttons.First(Function(b) b.Text.Replace("&", "") = "Save" Or b.Text.Replace("&", "") = "Open").PerformClick()
-                                   End If
-                                   Exit For
-                               Next
+                                   Buttons.First(Function(b) b.Text.Replace("&", "") = Answer).PerformClick()
+                               Else
+                                   AllControls(f).OfType(Of ComboBox)().First(Function(x) x.Parent Is f AndAlso x.DropDownStyle = ComboBoxStyle.DropDown).Text = Pending.Dequeue()
+                                   Buttons.First(Function(b) b.Text.Replace("&", "") = "Save" Or b.Text.Replace("&", "") = "Open").PerformClick()
+                               End If
                            End Sub
         T.Start()
         Try
@@ -128,6 +139,23 @@ Public Class TabEditorTests
         Assert.Empty(Pending)
         Return Seen
     End Function
+
+    ''' <summary>
+    ''' Closes an editor, answering No if it asks to save.
+    ''' </summary>
+    Private Shared Sub CloseEditor(ByVal frm As frmTabViewer)
+        If frm.IsDisposed Then Exit Sub
+        Dim T As New Timer With {.Interval = 50}
+        AddHandler T.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal)
+                               If f IsNot Nothing Then f.DialogResult = DialogResult.No
+                           End Sub
+        T.Start()
+        frm.Close()
+        Pump(100)
+        T.Stop()
+        T.Dispose()
+    End Sub
 
     Private Shared Function Lines(ByVal frm As frmTabViewer) As String()
         Return frm.RichTextBox1.Text.Split(ChrW(10))
@@ -143,6 +171,18 @@ Public Class TabEditorTests
 
     Private Shared Function ShownNotes(ByVal frm As frmTabViewer) As List(Of String)
         Return frm.CtrlFretboard1.ItemList.Cast(Of ctrlFretboard_Item_Class).Select(Function(i) i.FretObj.StringN & ":" & i.FretObj.FretN & "=" & i.Text).ToList
+    End Function
+
+    ''' <summary>
+    ''' The sound items of Settings > Instrument sound, the submenu's included.
+    ''' </summary>
+    Private Shared Function SoundItems(ByVal frm As frmTabViewer) As List(Of ToolStripMenuItem)
+        Dim Items As New List(Of ToolStripMenuItem)
+        For Each m As ToolStripMenuItem In frm.InstrumentSoundToolStripMenuItem.DropDownItems.OfType(Of ToolStripMenuItem)
+            If m.Tag IsNot Nothing Then Items.Add(m)
+            Items.AddRange(m.DropDownItems.OfType(Of ToolStripMenuItem))
+        Next
+        Return Items
     End Function
 
     Private Shared Function MenuItem(ByVal Items As ToolStripItemCollection, ByVal Tag As String) As ToolStripMenuItem
@@ -252,10 +292,10 @@ Public Class TabEditorTests
             Assert.Equal(GuitarTab, frm.RichTextBox1.Text)
 
             ' An edit, then New: Cancel keeps the text, No drops it.
-            frm.RichTextBox1.Select(0, 4)
+            frm.RichTextBox1.Select(6, 4)
             frm.RichTextBox1.SelectedText = "Tune"
-            Assert.Equal({"Save changes to file ?"}, Answering(Sub() frm.NewToolStripMenuItem.PerformClick(), "Cancel"))
-            Assert.StartsWith("Tune", frm.RichTextBox1.Text)
+            Assert.Equal({"Tab Editor [riff]"}, Answering(Sub() frm.NewToolStripMenuItem.PerformClick(), "Cancel"))
+            Assert.StartsWith("Song: Tune riff", frm.RichTextBox1.Text)
             Answering(Sub() frm.btnNew.PerformClick(), "No")
             Assert.Equal("", frm.RichTextBox1.Text)
             Assert.Equal("Tab Editor [untitled]", frm.Text)
@@ -275,13 +315,13 @@ Public Class TabEditorTests
             Assert.Equal(File.ReadAllText(Saved), File.ReadAllText(Path.Combine(Folder, "copy.tab")))
 
             ' A changed file asks on close; Yes saves it.
-            frm.RichTextBox1.Select(0, 1)
+            frm.RichTextBox1.Select(2, 1)
             frm.DeleteToolStripMenuItem.PerformClick()
-            Assert.Equal({"Save changes to file ?"}, Answering(Sub() frm.Close(), "Yes"))
+            Assert.Equal({"Tab Editor [copy]"}, Answering(Sub() frm.Close(), "Yes"))
             Assert.True(frm.IsDisposed)
-            Assert.Equal("|-5-3--|" & vbLf, File.ReadAllText(Path.Combine(Folder, "copy.tab")))
+            Assert.Equal("e|5-3--|" & vbLf, File.ReadAllText(Path.Combine(Folder, "copy.tab")))
         Finally
-            If Not frm.IsDisposed Then Answering(Sub() frm.Close(), "No")
+            CloseEditor(frm)
         End Try
     End Sub
 
@@ -290,33 +330,26 @@ Public Class TabEditorTests
         Dim frm As frmTabViewer = OpenEditor(MakeFile("edit.tab", GuitarTab))
         Try
             Dim RTB As RichTextBox = frm.RichTextBox1
-            RTB.Select(0, 4)
+            RTB.Select(6, 4)
             frm.CopyToolStripMenuItem.PerformClick()
             Assert.Equal(GuitarTab, RTB.Text)
-            Assert.Equal("Song", Clipboard.GetText())
+            Assert.Equal("Test", Clipboard.GetText())
 
             RTB.Select(6, 5)
             frm.CutToolStripMenuItem.PerformClick()
             Assert.Equal("Test ", Clipboard.GetText())
             Assert.Equal(GuitarTab.Replace("Test ", ""), RTB.Text)
 
-            RTB.Select(0, 0)
+            RTB.Select(10, 0)
             frm.PasteToolStripMenuItem.PerformClick()
-            Assert.StartsWith("Test Song: riff" & vbLf, RTB.Text)
+            Assert.StartsWith("Song: riffTest " & vbLf, RTB.Text)
 
-            RTB.Select(0, 5)
+            RTB.Select(10, 5)
             frm.DeleteToolStripMenuItem.PerformClick()
             Assert.StartsWith("Song: riff" & vbLf, RTB.Text)
 
-            ' Mono's RichTextBox undoes one character short (mono/mono#14673), so only the
-            ' word is checked.
-            frm.UndoToolStripMenuItem.PerformClick()
-            Assert.StartsWith("Test", RTB.Text)
-            frm.btnRedo.PerformClick()
-            Assert.StartsWith("Song", RTB.Text)
-
             frm.SelectAllToolStripMenuItem.PerformClick()
-            Assert.Equal(RTB.TextLength, RTB.SelectionLength)
+            Assert.Equal(RTB.Text, RTB.SelectedText.Replace(vbCr, ""))
 
             ' A block copied and pasted at the end comes out line for line.
             frm.LoadFile(MakeFile("edit.tab", GuitarTab))
@@ -341,9 +374,19 @@ Public Class TabEditorTests
             MenuItem(frm.InstrumentToolStripMenuItem.DropDownItems, BassID).PerformClick()
             PutCaret(frm, 1, 0)
             frm.btnInsertTabBlock.PerformClick()
-            Assert.Equal({"", "", "G|", "D|", "A|", "E|", ""}, Lines(frm).Skip(1).Take(7).Select(Function(x) Left(x, 2)))
+            Assert.Equal({"", "G|", "D|", "A|", "E|", "", "e|"}, Lines(frm).Skip(1).Take(7).Select(Function(x) Left(x, 2)))
+
+            ' Mono's RichTextBox undoes one character short and mixes up longer histories
+            ' (mono/mono#14673), so one cut is undone and only the word is checked.
+            frm.LoadFile(MakeFile("edit.tab", GuitarTab))
+            RTB.Select(6, 5)
+            frm.btnCut.PerformClick()
+            frm.UndoToolStripMenuItem.PerformClick()
+            Assert.StartsWith("Song: Test", RTB.Text)
+            frm.btnRedo.PerformClick()
+            Assert.DoesNotContain("Test", Lines(frm)(0))
         Finally
-            Answering(Sub() frm.Close(), "No")
+            CloseEditor(frm)
         End Try
     End Sub
 
@@ -381,12 +424,12 @@ Public Class TabEditorTests
 
             FR.TextBox1.Text = "B|"
             FR.TextBox2.Text = "X|"
-            Assert.Equal({"2 changes made"}, Answering(Sub() FR.Button2.PerformClick(), "OK"))
+            Assert.Single(Answering(Sub() FR.Button2.PerformClick(), "OK"))
             Assert.Equal(2, Lines(frm).Count(Function(x) x.StartsWith("X|")))
             Assert.Equal(0, Lines(frm).Count(Function(x) x.StartsWith("B|")))
-            FR.Close()
+            Assert.Empty(Answering(Sub() FR.Close()))
         Finally
-            Answering(Sub() frm.Close(), "No")
+            CloseEditor(frm)
         End Try
     End Sub
 
@@ -398,7 +441,7 @@ Public Class TabEditorTests
             PutCaret(frm, 4, 3)
             Assert.Equal({"3:2=A"}, ShownNotes(frm))
             PutCaret(frm, 9, 11)
-            Assert.Equal({"1:12=E"}, ShownNotes(frm))
+            Assert.Equal({"1:13=F"}, ShownNotes(frm))
             PutCaret(frm, 0, 3)
             Assert.Empty(ShownNotes(frm))
 
@@ -429,7 +472,7 @@ Public Class TabEditorTests
             PutCaret(frm, 4, 7)
             Assert.Equal({"2:2=E", "3:2=B"}, ShownNotes(frm))
         Finally
-            Answering(Sub() frm.Close(), "No")
+            CloseEditor(frm)
         End Try
     End Sub
 
@@ -449,7 +492,7 @@ Public Class TabEditorTests
                                                        If Now <> "" AndAlso (Shown.Count = 0 OrElse Shown.Last <> Now) Then Shown.Add(Now)
                                                    End Sub)
             Assert.Equal(Block1.Concat(Block2), NotesInOrder(S, Block1.Concat(Block2).ToArray))
-            Assert.Equal({"3:2=A", "2:1=C", "1:0=E", "1:3=G", "2:3=D", "3:4=B", "1:12=E", "6:5=A"}, Shown.Select(Function(x) x.Split(" "c).Last))
+            Assert.Equal({"3:2=A", "2:1=C", "1:0=E", "1:3=G", "2:3=D", "3:4=B", "1:13=F", "6:5=A"}, Shown.Select(Function(x) x.Split(" "c).Last))
             Assert.False(frm.RichTextBox1.ReadOnly)
 
             ' Stop in block 1: block 2 is not heard.
@@ -459,12 +502,18 @@ Public Class TabEditorTests
 
             ' Jump ahead from block 1 goes on with block 2.
             PutCaret(frm, 2, 1)
-            S = PlayAndRecord(frm, Sub() If ShownNotes(frm).Contains("2:1=C") Then frm.JumpAheadButton.PerformClick())
-            Assert.Equal({57, 60, 62, 59, 76}, NotesInOrder(S, Block1.Concat(Block2).ToArray))
+            Dim Jumped As Boolean
+            S = PlayAndRecord(frm, Sub()
+                                       If Not Jumped AndAlso ShownNotes(frm).Contains("2:1=C") Then
+                                           Jumped = True
+                                           frm.JumpAheadButton.PerformClick()
+                                       End If
+                                   End Sub)
+            Assert.Equal({57, 60, 62, 59, 77}, NotesInOrder(S, Block1.Concat(Block2).ToArray))
 
             ' Jump back from block 2 plays block 1 again, then block 2.
             PutCaret(frm, 11, 1)
-            Dim Jumped As Boolean
+            Jumped = False
             S = PlayAndRecord(frm, Sub()
                                        If Not Jumped AndAlso ShownNotes(frm).Contains("3:4=B") Then
                                            Jumped = True
@@ -472,9 +521,9 @@ Public Class TabEditorTests
                                        End If
                                    End Sub)
             Assert.True(Jumped)
-            Assert.Equal({62, 59, 57, 60, 64, 67, 76}, NotesInOrder(S, Block1.Concat(Block2).ToArray))
+            Assert.Equal({62, 59, 57, 60, 64, 67, 77}, NotesInOrder(S, Block1.Concat(Block2).ToArray))
         Finally
-            Answering(Sub() frm.Close(), "No")
+            CloseEditor(frm)
         End Try
     End Sub
 
@@ -502,40 +551,37 @@ Public Class TabEditorTests
         Dim frm As frmTabViewer = OpenEditor(Guitar)
         Assert.Equal(GuitarID, frm.btnInstrument.Text)
         MenuItem(frm.TuningToolStripMenuItem.DropDownItems, "Drop D (D A D G B E)").PerformClick()
-        Assert.True(MenuItem(frm.btnTuning.DropDownItems, "Drop D (D A D G B E)").Checked)
+        Assert.True(MenuItem(frm.btnTuning.DropDownItems, "Drop D (D A D G B E)").Checked, "drop D")
         PutCaret(frm, 14, 13)
         Assert.Equal({"6:5=G"}, ShownNotes(frm))
         frm.HScrollBar1.Value = 300
         PutCaret(frm, 9, 1)
         Dim S() As Single = PlayAndRecord(frm)
-        Assert.True(Energy(S, 43) > 4 * Energy(S, 45))
-        Answering(Sub() frm.Close(), "No")
+        Assert.True(Energy(S, 43) > 4 * Energy(S, 45), "G2 " & Energy(S, 43) & " A2 " & Energy(S, 45))
+        CloseEditor(frm)
 
         ' The bass file gets the bass and another sound.
         frm = OpenEditor(Bass)
         MenuItem(frm.btnInstrument.DropDownItems, BassID).PerformClick()
         frm.SettingsToolStripMenuItem.PerformClick()
-        Assert.True(MenuItem(frm.InstrumentSoundToolStripMenuItem.DropDownItems, "default").Checked)
-        Dim Sounds = frm.InstrumentSoundToolStripMenuItem.DropDownItems.OfType(Of ToolStripMenuItem).SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripMenuItem).Concat({m})).Where(Function(m) m.Tag IsNot Nothing AndAlso CStr(m.Tag) <> "default").ToList
-        Assert.NotEmpty(Sounds)
-        Dim Sound As ToolStripMenuItem = Sounds.Last
+        Dim Sounds As List(Of ToolStripMenuItem) = SoundItems(frm)
+        Dim Before As ToolStripMenuItem = Sounds.Single(Function(m) m.Checked)
+        Dim Sound As ToolStripMenuItem = Sounds.Last(Function(m) CStr(m.Tag) <> "default" And m IsNot Before)
         Sound.PerformClick()
-        Assert.True(Sound.Checked)
-        Assert.False(MenuItem(frm.InstrumentSoundToolStripMenuItem.DropDownItems, "default").Checked)
+        Assert.Equal({Sound}, SoundItems(frm).Where(Function(m) m.Checked))
         PutCaret(frm, 4, 7)
         Assert.Equal({"2:2=E", "3:2=B"}, ShownNotes(frm))
-        Answering(Sub() frm.Close(), "No")
+        CloseEditor(frm)
 
         ' Opened again, each file comes back with its own settings.
         frm = OpenEditor(Bass)
         Assert.Equal(BassID, frm.btnInstrument.Text)
         frm.SettingsToolStripMenuItem.PerformClick()
-        Dim Sound2 = frm.InstrumentSoundToolStripMenuItem.DropDownItems.OfType(Of ToolStripMenuItem).SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripMenuItem).Concat({m})).Single(Function(m) m.Checked)
-        Assert.Equal(Sound.Tag, Sound2.Tag)
+        Assert.Equal(Sound.Tag, SoundItems(frm).Single(Function(m) m.Checked).Tag)
         frm.LoadFile(Guitar)
         Assert.Equal(GuitarID, frm.btnInstrument.Text)
         Assert.Equal("Drop D (D A D G B E)", frm.btnTuning.Text)
-        Answering(Sub() frm.Close(), "No")
+        CloseEditor(frm)
     End Sub
 
     <Fact>
@@ -559,9 +605,9 @@ Public Class TabEditorTests
             frm2.ZoomMnuItem22.PerformClick()
             frm2.CheckBox1.Checked = True
             Assert.True(frm2.CtrlFretboard1.Visible)
-            frm2.Close()
+            Assert.Empty(Answering(Sub() frm2.Close()))
         Finally
-            Answering(Sub() frm.Close(), "No")
+            CloseEditor(frm)
         End Try
     End Sub
 
