@@ -581,6 +581,16 @@ Public Class TabEditorTests
         frm.LoadFile(Guitar)
         Assert.Equal(GuitarID, frm.btnInstrument.Text)
         Assert.Equal("Drop D (D A D G B E)", frm.btnTuning.Text)
+
+        ' A file whose instrument is gone opens with the default guitar and its own tuning.
+        MenuItem(frm.btnInstrument.DropDownItems, BassID).PerformClick()
+        Dim Gone As String = MakeFile("gone.tab", GuitarTab)
+        selviZo.Settings.AppSettings.TabFileSettings.Add(New selviZo.Settings.TabFileSettings_Class With {.FileName = Gone, .Length = Len(GuitarTab), .SelectedInstrumentID = "Banjo (5 string)", .SelectedTuningID = "Open G", .PlaybackSpeed = 350}, LCase(Gone))
+        frm.LoadFile(Gone)
+        Assert.Equal(GuitarID, frm.btnInstrument.Text)
+        Assert.Equal("Standard", frm.btnTuning.Text)
+        PutCaret(frm, 4, 3)
+        Assert.Equal({"3:2=A"}, ShownNotes(frm))
         CloseEditor(frm)
     End Sub
 
