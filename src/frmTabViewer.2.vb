@@ -448,6 +448,9 @@ Partial Public Class frmTabViewer
     End Sub
 
     Private Sub RichTextBox1_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles RichTextBox1.PreviewKeyDown
+        ' Ctrl+C, V, X and Z typed in the text also fire the Edit menu's shortcut keys, whose
+        ' handlers call this with no sender, so from the text only Ctrl+Y is done here.
+        If sender IsNot Nothing AndAlso e.KeyCode <> Keys.Y Then Exit Sub
         'if playingtab = false   
         If Me.PlayingTab = False Then
             If e.Control = True Then

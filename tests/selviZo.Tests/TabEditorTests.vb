@@ -344,7 +344,13 @@ Public Class TabEditorTests
             frm.PasteToolStripMenuItem.PerformClick()
             Assert.StartsWith("Song: riffTest " & vbLf, RTB.Text)
 
-            RTB.Select(10, 5)
+            ' Ctrl+V typed in the text reaches the text box, then the Edit menu's shortcut: one paste.
+            RTB.Select(10, 0)
+            GetType(Control).GetMethod("OnPreviewKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(RTB, {New PreviewKeyDownEventArgs(Keys.Control Or Keys.V)})
+            frm.PasteToolStripMenuItem.PerformClick()
+            Assert.StartsWith("Song: riffTest Test " & vbLf, RTB.Text)
+
+            RTB.Select(10, 10)
             frm.DeleteToolStripMenuItem.PerformClick()
             Assert.StartsWith("Song: riff" & vbLf, RTB.Text)
 
