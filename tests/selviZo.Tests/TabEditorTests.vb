@@ -549,7 +549,7 @@ Public Class TabEditorTests
     End Sub
 
     <Fact>
-    Public Sub InstrumentTuningAndSoundChangeWhatIsShownAndHeardAndStayWithTheFile()
+    Public Sub InstrumentTuningSoundAndSpeedChangeWhatIsShownAndHeardAndStayWithTheFile()
         Dim Guitar As String = MakeFile("tuning.tab", GuitarTab)
         Dim Bass As String = MakeFile("bass.tab", BassTab)
 
@@ -587,6 +587,7 @@ Public Class TabEditorTests
         frm.LoadFile(Guitar)
         Assert.Equal(GuitarID, frm.btnInstrument.Text)
         Assert.Equal("Drop D (D A D G B E)", frm.btnTuning.Text)
+        Assert.Equal("300 %", frm.Label2.Text)
 
         ' A file whose instrument is gone opens with the default guitar and its own tuning.
         MenuItem(frm.btnInstrument.DropDownItems, BassID).PerformClick()
@@ -601,7 +602,7 @@ Public Class TabEditorTests
     End Sub
 
     <Fact>
-    Public Sub ZoomAndViewFretboardAreRememberedAndPrintSendsTheTab()
+    Public Sub ZoomAndViewFretboardAreRemembered()
         Dim frm As frmTabViewer = OpenEditor(MakeFile("view.tab", GuitarTab))
         Try
             frm.ZoomMnuItem4.PerformClick()
