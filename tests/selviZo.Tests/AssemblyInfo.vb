@@ -1,0 +1,2 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("selviZo.Tests.MainWindowLastOrderer", "selviZo.Tests")>
