@@ -75,6 +75,7 @@ Public Class FretboardTests
             Dim Root = Roots.First(Function(I) Board.ClientRectangle.Contains(Center(I.Rect)))
             Click(Board, Center(Root.Rect))
             Assert.Same(Root, Played)
+            Frm.Close()
         End Using
     End Sub
 
@@ -97,6 +98,7 @@ Public Class FretboardTests
             Render(Board)
             Answering(DialogResult.Yes, Sub() Click(Board, Center(OnFret3.Rect), MouseButtons.Right))
             Assert.DoesNotContain(Board.ItemList, Function(I) I.FretObj.NoteN = NotesEnum.D)
+            Frm.Close()
         End Using
     End Sub
 
@@ -126,6 +128,7 @@ Public Class FretboardTests
                 Assert.Equal(Head.ToArgb, Bmp.GetPixel(Bmp.Width - 3, 0).ToArgb)
                 Assert.NotEqual(Head.ToArgb, Bmp.GetPixel(2, 0).ToArgb)
             Finally
+                Frm.Close()
                 Settings.AppSettings.Global.LeftHandedFretboard = WasLeftHanded
                 MessageClasses.MsgManager.SendMessage(MessageClasses.Messages.FretboardHandMode_Changed)
             End Try
@@ -159,6 +162,7 @@ Public Class FretboardTests
                 End Using
             Next
             IO.File.Delete(FilePath)
+            Frm.Close()
         End Using
     End Sub
 
