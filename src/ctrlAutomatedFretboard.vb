@@ -491,13 +491,9 @@ Public Class ctrlAutomatedFretboard
     Private Sub UpdateMidiObj()
         'Update the Midi object and the TuningID if requested
         If Me.HandleMidiOBJ Then
-            Dim TempInst As Instrument_Class = NotesStuffModule.GetInstrument_ByID(Me.wSelectedInstrumentID, False)
-
             Midi.TuningID = Me.wSelectedTuningID
+            ' Also requests the instrument's patch, or the default guitar when it has none.
             Midi.InstrumentID = Me.wSelectedInstrumentID
-
-            'Request the default patch for the instrument
-            Midi.RequestPatch(TempInst.PatchID)
         End If
     End Sub
 

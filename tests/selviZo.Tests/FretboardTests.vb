@@ -50,6 +50,25 @@ Public Class FretboardTests
         End Using
     End Sub
 
+    ' Starts the program's audio into a fresh WAV file, as the main window starts it.
+    Private Shared Function StartAudioIntoWav() As String
+        EnsureStarted()
+        Dim WavPath As String = IO.Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", WavPath)
+        Global_MidiObj = New Midi_Class
+        InitAudio(0)
+        Return WavPath
+    End Function
+
+    Private Shared Function LoudestSample(ByVal WavPath As String, ByVal FromByte As Long) As Integer
+        Dim Data() As Byte = IO.File.ReadAllBytes(WavPath)
+        Dim Loudest As Integer = 0
+        For I As Integer = CInt(Math.Max(44, FromByte)) To Data.Length - 2 Step 2
+            Loudest = Math.Max(Loudest, Math.Abs(CInt(BitConverter.ToInt16(Data, I))))
+        Next
+        Return Loudest
+    End Function
+
     Private Shared Function NewGuitarBoard() As ctrlFretboard
         EnsureStarted()
         Dim Board As New ctrlFretboard With {.Size = New Size(400, 150)}
@@ -59,24 +78,34 @@ Public Class FretboardTests
 
     <Fact>
     Public Sub ChordsWindowShowsCMajorWithTheRootMarkedAndAClickPlaysANote()
-        Using Frm As New frmRefChords
-            ShowForm(Frm)
-            Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
+        Dim WavPath As String = StartAudioIntoWav()
+        Try
+            Using Frm As New frmRefChords
+                ShowForm(Frm)
+                Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
 
-            Dim Notes = Board.ItemList.Select(Function(I) I.FretObj.NoteN).Distinct.OrderBy(Function(N) N).ToArray
-            Assert.Equal({NotesEnum.C, NotesEnum.E, NotesEnum.G}, Notes)
-            Dim Roots = Board.ItemList.Where(Function(I) I.Colors Is ctrlFretboard_Item_Colors.RootItemColor).ToList
-            Assert.NotEmpty(Roots)
-            Assert.All(Roots, Sub(I) Assert.Equal(NotesEnum.C, I.FretObj.NoteN))
+                Dim Notes = Board.ItemList.Select(Function(I) I.FretObj.NoteN).Distinct.OrderBy(Function(N) N).ToArray
+                Assert.Equal({NotesEnum.C, NotesEnum.E, NotesEnum.G}, Notes)
+                Dim Roots = Board.ItemList.Where(Function(I) I.Colors Is ctrlFretboard_Item_Colors.RootItemColor).ToList
+                Assert.NotEmpty(Roots)
+                Assert.All(Roots, Sub(I) Assert.Equal(NotesEnum.C, I.FretObj.NoteN))
 
-            Dim Played As ctrlFretboard_Item_Class = Nothing
-            AddHandler Frm.CtrlAutomatedFretboard1.ItemClicked, Sub(I) Played = I
-            Render(Board)
-            Dim Root = Roots.First(Function(I) Board.ClientRectangle.Contains(Center(I.Rect)))
-            Click(Board, Center(Root.Rect))
-            Assert.Same(Root, Played)
-            Frm.Close()
-        End Using
+                Dim Played As ctrlFretboard_Item_Class = Nothing
+                AddHandler Frm.CtrlAutomatedFretboard1.ItemClicked, Sub(I) Played = I
+                Render(Board)
+                Dim Root = Roots.First(Function(I) Board.ClientRectangle.Contains(Center(I.Rect)))
+                Pump(200)
+                Dim Before As Long = New IO.FileInfo(WavPath).Length
+                Click(Board, Center(Root.Rect))
+                Assert.Same(Root, Played)
+                Pump(500)
+                Assert.True(LoudestSample(WavPath, Before) > 1000)
+                Frm.Close()
+            End Using
+        Finally
+            UnloadAudio()
+            Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
+        End Try
     End Sub
 
     <Fact>
