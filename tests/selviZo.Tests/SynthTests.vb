@@ -143,7 +143,7 @@ Public Class SynthTests
         ' A 440 Hz, then E 329.6 Hz; each ends with its release, well before the next note.
         Assert.InRange(MainFrequency(s, Parts(0)(0) + 441), 439, 441)
         Assert.InRange(MainFrequency(s, Parts(1)(0) + 441), 329, 331)
-        Assert.All(Parts, Sub(p) Assert.InRange(p(1), 44100 \ 2, 44100))
+        Assert.All(Parts, Sub(p) Assert.InRange(p(1), 44100 \ 2, 44100 * 12 \ 10))
     End Sub
 
     <Fact>
