@@ -9,10 +9,13 @@ Imports selviZo.DLS
 ''' </summary>
 Public Class SynthTests
 
+    ' Audio as at program start (after unloading audio another test left running), with a fresh
+    ' channel table and the device writing to a new WAV file.
     Private Shared Function StartAudio() As String
         Dim OutWav As String = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", OutWav)
         EnsureStarted()
+        If Global_Synth IsNot Nothing Then UnloadAudio()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", OutWav)
         Global_MidiObj = New Midi_Class
         InitAudio(0)
         Return OutWav
@@ -20,6 +23,7 @@ Public Class SynthTests
 
     Private Shared Sub StopAudio()
         UnloadAudio()
+        Global_Synth = Nothing
         Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
     End Sub
 
