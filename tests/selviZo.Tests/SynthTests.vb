@@ -69,14 +69,6 @@ Public Class SynthTests
         Return BestF
     End Function
 
-    Private Shared Sub Pump(ByVal ms As Integer)
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        Do
-            Application.DoEvents()
-            Thread.Sleep(5)
-        Loop While sw.ElapsedMilliseconds < ms
-    End Sub
-
     ' Answers the next modal window: a message box with OK (its text is added to Seen), a file
     ' dialog with FilePath.
     Private Shared Function Answering(ByVal Seen As List(Of String), Optional ByVal FilePath As String = "") As Windows.Forms.Timer
