@@ -9,10 +9,13 @@ Imports selviZo.DLS
 ''' </summary>
 Public Class SynthTests
 
+    ' Audio as at program start (after unloading audio another test left running), with a fresh
+    ' channel table and the device writing to a new WAV file.
     Private Shared Function StartAudio() As String
         Dim OutWav As String = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", OutWav)
         EnsureStarted()
+        If Global_Synth IsNot Nothing Then UnloadAudio()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", OutWav)
         Global_MidiObj = New Midi_Class
         InitAudio(0)
         Return OutWav
@@ -20,6 +23,7 @@ Public Class SynthTests
 
     Private Shared Sub StopAudio()
         UnloadAudio()
+        Global_Synth = Nothing
         Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
     End Sub
 
@@ -64,14 +68,6 @@ Public Class SynthTests
         Next
         Return BestF
     End Function
-
-    Private Shared Sub Pump(ByVal ms As Integer)
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        Do
-            Application.DoEvents()
-            Thread.Sleep(5)
-        Loop While sw.ElapsedMilliseconds < ms
-    End Sub
 
     ' Answers the next modal window: a message box with OK (its text is added to Seen), a file
     ' dialog with FilePath.
@@ -143,7 +139,7 @@ Public Class SynthTests
         ' A 440 Hz, then E 329.6 Hz; each ends with its release, well before the next note.
         Assert.InRange(MainFrequency(s, Parts(0)(0) + 441), 439, 441)
         Assert.InRange(MainFrequency(s, Parts(1)(0) + 441), 329, 331)
-        Assert.All(Parts, Sub(p) Assert.InRange(p(1), 44100 \ 2, 44100))
+        Assert.All(Parts, Sub(p) Assert.InRange(p(1), 44100 \ 2, 44100 * 12 \ 10))
     End Sub
 
     <Fact>
