@@ -21,6 +21,7 @@ Partial Public Class frmTabViewer
     ''' This is a Win32 message: wParam 0 stops repainting and 1 resumes it.
     ''' </summary>
     Private Const WM_SETREDRAW As Integer = 11
+    Private Declare Function HideCaret Lib "user32" (ByVal hWnd As IntPtr) As Integer
     ''' <summary>
     ''' AllowTextFormat False makes TextChanged skip formatting. AllowFretboardUpdate False blocks
     ''' fretboard updates on selection changes.
@@ -447,6 +448,9 @@ Partial Public Class frmTabViewer
     End Sub
 
     Private Sub RichTextBox1_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles RichTextBox1.PreviewKeyDown
+        ' Ctrl+C, V, X and Z typed in the text also fire the Edit menu's shortcut keys, whose
+        ' handlers call this with no sender, so from the text only Ctrl+Y is done here.
+        If sender IsNot Nothing AndAlso e.KeyCode <> Keys.Y Then Exit Sub
         'if playingtab = false   
         If Me.PlayingTab = False Then
             If e.Control = True Then
@@ -466,10 +470,8 @@ Partial Public Class frmTabViewer
 
 
                         If tmpr = "" Then Exit Select
-                        ' Pasted text is inserted as RTF, already coloured at the configured tab
-                        ' font size.
-                        Dim tmpT As String = TabFormatting.PaintText_RTF(tmpr, True, True, CStr((AppSettings.Global.TabFontSize)))
-                        RichTextBox1.SelectedRtf = tmpT
+                        ' Pasted text is inserted already coloured.
+                        util_InsertText(tmpr)
                     Case Keys.X
                         RichTextBox1.Cut()                          'Removing contents from my TextBox and putting them into clipboard.
                     Case Keys.Z
@@ -479,6 +481,21 @@ Partial Public Class frmTabViewer
                 End Select
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Inserts plain text at the caret and colours it as PaintText_RTF does. Under Mono,
+    ''' SelectedRtf puts each line after the first at the start of the next line, so it is not used.
+    ''' </summary>
+    Private Sub util_InsertText(ByVal Text As String)
+        Text = TextParser_Class.Util_FixLineBreaks(Text)
+        Dim InsertStart As Integer = RichTextBox1.SelectionStart
+        RichTextBox1.SelectedText = Text
+        For Each Spch As Special_CharList_Class In TabFormatting.GetSpecialChars_From_Line(Text)
+            RichTextBox1.Select(InsertStart + Spch.CharN - 1, Spch.Length)
+            RichTextBox1.SelectionColor = Spch.Color
+        Next
+        RichTextBox1.Select(InsertStart + Len(Text), 0)
     End Sub
 
     Private Sub RichTextBox1_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox1.SelectionChanged
@@ -635,6 +652,14 @@ Partial Public Class frmTabViewer
     End Sub
 
     Private Sub frmTabViewer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' A playing tab is stopped first; the close is queued and runs once Play() has returned.
+        If PlayingTab Then
+            PlaybackStatus = PlayBackStatusENUM.Stopped
+            e.Cancel = True
+            Timer1.Tag = "close"
+            Timer1.Enabled = True
+            Exit Sub
+        End If
         If Not wfrmFindReplace Is Nothing Then wfrmFindReplace.Close()
         SaveCurFileSettings()
         ' MIDI is freed only when the close is not cancelled, so a cancelled close leaves playback
@@ -668,6 +693,7 @@ Partial Public Class frmTabViewer
 
         CheckCurrentZoom()
         UpdateFormTitle()
+        HScrollBar1_Scroll(Nothing, Nothing)
 
         ' The flag is cleared before CheckBox1 is set, so that assignment is not treated as
         ' initialisation.
