@@ -11,21 +11,14 @@ Public Class ExerciseTests
         Return Parent.Controls.Cast(Of Control).SelectMany(Function(C) {C}.Concat(AllControls(C)))
     End Function
 
-    Private Shared Sub Pump(ByVal Ms As Integer, Optional ByVal Done As Func(Of Boolean) = Nothing)
-        Dim Sw As Stopwatch = Stopwatch.StartNew
-        While Sw.ElapsedMilliseconds < Ms AndAlso (Done Is Nothing OrElse Not Done())
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        End While
-    End Sub
+    Private Shared AudioStarted As Boolean
 
     ' The form the manager's link label opens (its click hands GetExerciseForm(Tag) to frmMain).
     Private Shared Function OpenFromManager(ByVal Name As String) As frmExTemplate
         EnsureStarted()
-        ' The rest of the start sequence the manager rests on.
-        If ExModule.ExercisesList.Count = 0 Then
-            IO.Directory.CreateDirectory(util_Class.GetAbsolutePath(Global.selviZo.My.MySettings.Default.SettingsPath))
-            ExModule.LoadExercises()
+        ' The sound the main window's Load starts (the exercises play through it).
+        If Not AudioStarted Then
+            AudioStarted = True
             InitAudio(0)
         End If
         If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
