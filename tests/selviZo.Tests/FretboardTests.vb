@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Drawing
 Imports selviZo.PrivateTypes
 
 ''' <summary>
@@ -8,6 +9,7 @@ Public Class FretboardTests
 
     Private Shared Sub ShowForm(ByVal Frm As Form)
         EnsureStarted()
+        If Global_Synth Is Nothing Then InitAudio(0)
         If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
         Frm.Show()
         Application.DoEvents()
@@ -33,18 +35,39 @@ Public Class FretboardTests
         Return New Point(R.X + R.Width \ 2, R.Y + R.Height \ 2)
     End Function
 
-    ' Answers the next message box the window shows.
-    Private Shared Sub AnswerNextMsgBox(ByVal Answer As DialogResult)
-        Dim T As New Timer With {.Interval = 50}
-        AddHandler T.Tick, Sub()
-                               Dim Box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal)
-                               If Box IsNot Nothing Then
-                                   T.Stop()
-                                   Box.DialogResult = Answer
-                               End If
-                           End Sub
-        T.Start()
+    ' Runs Action, answering the message box it shows.
+    Private Shared Sub Answering(ByVal Answer As DialogResult, ByVal Action As Action)
+        Using T As New Timer With {.Interval = 50}
+            AddHandler T.Tick, Sub()
+                                   Dim Box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal)
+                                   If Box IsNot Nothing Then
+                                       T.Stop()
+                                       Box.DialogResult = Answer
+                                   End If
+                               End Sub
+            T.Start()
+            Action()
+        End Using
     End Sub
+
+    ' Starts the program's audio into a fresh WAV file, as the main window starts it.
+    Private Shared Function StartAudioIntoWav() As String
+        EnsureStarted()
+        Dim WavPath As String = IO.Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", WavPath)
+        Global_MidiObj = New Midi_Class
+        InitAudio(0)
+        Return WavPath
+    End Function
+
+    Private Shared Function LoudestSample(ByVal WavPath As String, ByVal FromByte As Long) As Integer
+        Dim Data() As Byte = IO.File.ReadAllBytes(WavPath)
+        Dim Loudest As Integer = 0
+        For I As Integer = CInt(Math.Max(44, FromByte)) To Data.Length - 2 Step 2
+            Loudest = Math.Max(Loudest, Math.Abs(CInt(BitConverter.ToInt16(Data, I))))
+        Next
+        Return Loudest
+    End Function
 
     Private Shared Function NewGuitarBoard() As ctrlFretboard
         EnsureStarted()
@@ -55,23 +78,34 @@ Public Class FretboardTests
 
     <Fact>
     Public Sub ChordsWindowShowsCMajorWithTheRootMarkedAndAClickPlaysANote()
-        Using Frm As New frmRefChords
-            ShowForm(Frm)
-            Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
+        Dim WavPath As String = StartAudioIntoWav()
+        Try
+            Using Frm As New frmRefChords
+                ShowForm(Frm)
+                Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
 
-            Dim Notes = Board.ItemList.Select(Function(I) I.FretObj.NoteN).Distinct.OrderBy(Function(N) N).ToArray
-            Assert.Equal({NotesEnum.C, NotesEnum.E, NotesEnum.G}, Notes)
-            Dim Roots = Board.ItemList.Where(Function(I) I.Colors Is ctrlFretboard_Item_Colors.RootItemColor).ToList
-            Assert.NotEmpty(Roots)
-            Assert.All(Roots, Sub(I) Assert.Equal(NotesEnum.C, I.FretObj.NoteN))
+                Dim Notes = Board.ItemList.Select(Function(I) I.FretObj.NoteN).Distinct.OrderBy(Function(N) N).ToArray
+                Assert.Equal({NotesEnum.C, NotesEnum.E, NotesEnum.G}, Notes)
+                Dim Roots = Board.ItemList.Where(Function(I) I.Colors Is ctrlFretboard_Item_Colors.RootItemColor).ToList
+                Assert.NotEmpty(Roots)
+                Assert.All(Roots, Sub(I) Assert.Equal(NotesEnum.C, I.FretObj.NoteN))
 
-            Dim Played As ctrlFretboard_Item_Class = Nothing
-            AddHandler Frm.CtrlAutomatedFretboard1.ItemClicked, Sub(I) Played = I
-            Render(Board)
-            Dim Root = Roots.First(Function(I) Board.ClientRectangle.Contains(Center(I.Rect)))
-            Click(Board, Center(Root.Rect))
-            Assert.Same(Root, Played)
-        End Using
+                Dim Played As ctrlFretboard_Item_Class = Nothing
+                AddHandler Frm.CtrlAutomatedFretboard1.ItemClicked, Sub(I) Played = I
+                Render(Board)
+                Dim Root = Roots.First(Function(I) Board.ClientRectangle.Contains(Center(I.Rect)))
+                Pump(200)
+                Dim Before As Long = New IO.FileInfo(WavPath).Length
+                Click(Board, Center(Root.Rect))
+                Assert.Same(Root, Played)
+                Pump(500)
+                Assert.True(LoudestSample(WavPath, Before) > 1000)
+                Frm.Close()
+            End Using
+        Finally
+            UnloadAudio()
+            Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
+        End Try
     End Sub
 
     <Fact>
@@ -86,15 +120,14 @@ Public Class FretboardTests
             ' C major on the B string: C at fret 1, D at fret 3, so fret 2 (C#) between them is empty.
             Dim OnFret1 = Board.ItemList.First(Function(I) I.FretObj.StringN = 2 AndAlso I.FretObj.FretN = 1)
             Dim OnFret3 = Board.ItemList.First(Function(I) I.FretObj.StringN = 2 AndAlso I.FretObj.FretN = 3)
-            AnswerNextMsgBox(DialogResult.Yes)
-            Click(Board, New Point((Center(OnFret1.Rect).X + Center(OnFret3.Rect).X) \ 2, Center(OnFret1.Rect).Y))
+            Answering(DialogResult.Yes, Sub() Click(Board, New Point((Center(OnFret1.Rect).X + Center(OnFret3.Rect).X) \ 2, Center(OnFret1.Rect).Y)))
             Assert.Contains(Board.ItemList, Function(I) I.FretObj.NoteN = NotesEnum.Db AndAlso I.Colors Is ctrlFretboard_Item_Colors.NewItemColor)
             Assert.DoesNotContain(Board.FretObjList, Function(F) F.NoteN = NotesEnum.Db)
 
             Render(Board)
-            AnswerNextMsgBox(DialogResult.Yes)
-            Click(Board, Center(OnFret3.Rect), MouseButtons.Right)
+            Answering(DialogResult.Yes, Sub() Click(Board, Center(OnFret3.Rect), MouseButtons.Right))
             Assert.DoesNotContain(Board.ItemList, Function(I) I.FretObj.NoteN = NotesEnum.D)
+            Frm.Close()
         End Using
     End Sub
 
@@ -124,6 +157,7 @@ Public Class FretboardTests
                 Assert.Equal(Head.ToArgb, Bmp.GetPixel(Bmp.Width - 3, 0).ToArgb)
                 Assert.NotEqual(Head.ToArgb, Bmp.GetPixel(2, 0).ToArgb)
             Finally
+                Frm.Close()
                 Settings.AppSettings.Global.LeftHandedFretboard = WasLeftHanded
                 MessageClasses.MsgManager.SendMessage(MessageClasses.Messages.FretboardHandMode_Changed)
             End Try
@@ -139,11 +173,12 @@ Public Class FretboardTests
         Using Frm As New frmRefChords
             ShowForm(Frm)
             Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
-            Dim FilePath As String = IO.Path.Combine(IO.Path.GetTempPath(), "selviZo.Tests.fretboard." & Process.GetCurrentProcess().Id & ".png")
+            ' The file the print button writes (a path joined with "\").
+            Dim FilePath As String = MainModule.PrintObj.PictureFilePath
             For Each Mode As ctrlFretboard.SaveToBitmap_Options_Enum In {ctrlFretboard.SaveToBitmap_Options_Enum.Default, ctrlFretboard.SaveToBitmap_Options_Enum.WhiteBackground}
                 Dim W, H As Integer
                 Assert.True(Board.SaveToBitmap(FilePath, Mode, W, H))
-                Using Png As New Bitmap(FilePath)
+                Using File As New IO.FileStream(FilePath, IO.FileMode.Open), Png As New Bitmap(File)
                     Assert.Equal(New Size(W, H), Png.Size)
                     ' The whole neck, not just the part in view.
                     Assert.True(W > Board.Width)
@@ -156,6 +191,7 @@ Public Class FretboardTests
                 End Using
             Next
             IO.File.Delete(FilePath)
+            Frm.Close()
         End Using
     End Sub
 
