@@ -11,17 +11,9 @@ Public Class ExerciseTests
         Return Parent.Controls.Cast(Of Control).SelectMany(Function(C) {C}.Concat(AllControls(C)))
     End Function
 
-    Private Shared AudioStarted As Boolean
-
     ' The form the manager's link label opens (its click hands GetExerciseForm(Tag) to frmMain).
     Private Shared Function OpenFromManager(ByVal Name As String) As frmExTemplate
-        EnsureStarted()
-        ' The sound the main window's Load starts (the exercises play through it).
-        If Not AudioStarted Then
-            AudioStarted = True
-            InitAudio(0)
-        End If
-        If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+        EnsureAudio()
         Dim Frm As Form
         Using Mgr As New frmExManager
             Dim Link As Label = AllControls(Mgr).OfType(Of Label).Single(Function(L) StrComp(CStr(L.Tag), Name, CompareMethod.Text) = 0)

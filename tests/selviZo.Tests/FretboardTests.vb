@@ -8,9 +8,7 @@ Imports selviZo.PrivateTypes
 Public Class FretboardTests
 
     Private Shared Sub ShowForm(ByVal Frm As Form)
-        EnsureStarted()
-        If Global_Synth Is Nothing Then InitAudio(0)
-        If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+        EnsureAudio()
         Frm.Show()
         Application.DoEvents()
     End Sub
@@ -52,11 +50,8 @@ Public Class FretboardTests
 
     ' Starts the program's audio into a fresh WAV file, as the main window starts it.
     Private Shared Function StartAudioIntoWav() As String
-        EnsureStarted()
         Dim WavPath As String = IO.Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", WavPath)
-        Global_MidiObj = New Midi_Class
-        InitAudio(0)
+        RestartAudio(WavPath)
         Return WavPath
     End Function
 
@@ -103,8 +98,7 @@ Public Class FretboardTests
                 Frm.Close()
             End Using
         Finally
-            UnloadAudio()
-            Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
+            RestartAudio(Nothing)
         End Try
     End Sub
 

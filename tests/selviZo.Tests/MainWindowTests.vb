@@ -37,6 +37,8 @@ Public Class MainWindowTests
     Public Sub FirstStartMenusTabListAndExit()
         EnsureStarted()
         Dim Main As frmMain = Global_frmMain
+        StopAudio()
+        Global_frmHelp = Nothing
 
         ' First start: language window, then the main window and the setup wizard.
         Assert.True(LanguageWindowShown)

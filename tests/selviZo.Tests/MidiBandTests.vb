@@ -11,9 +11,7 @@ Public Class MidiBandTests
 
 #Region "Helpers"
     Private Shared Function OpenBand() As frmMidiBand
-        EnsureStarted()
-        If Global_Synth Is Nothing Then InitAudio(0)
-        If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+        EnsureAudio()
         Dim frm As New frmMidiBand
         frm.Show()
         Application.DoEvents()

@@ -13,19 +13,9 @@ Public Class SynthTests
     ' channel table and the device writing to a new WAV file.
     Private Shared Function StartAudio() As String
         Dim OutWav As String = Path.GetTempFileName()
-        EnsureStarted()
-        If Global_Synth IsNot Nothing Then UnloadAudio()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", OutWav)
-        Global_MidiObj = New Midi_Class
-        InitAudio(0)
+        RestartAudio(OutWav)
         Return OutWav
     End Function
-
-    Private Shared Sub StopAudio()
-        UnloadAudio()
-        Global_Synth = Nothing
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
-    End Sub
 
     ' Left channel of the 44100 Hz stereo WAV file written by the audio device.
     Private Shared Function ReadLeft(ByVal WavPath As String) As Double()
@@ -111,8 +101,8 @@ Public Class SynthTests
             Assert.Equal(DefaultDLSName, Sets(1).Name)
             Assert.Equal("gm.dls", Path.GetFileName(Sets(1).FilePath))
         Finally
-            StopAudio()
             selviZo.Settings.AppSettings.DLS_List.Remove(Missing)
+            RestartAudio(Nothing)
         End Try
         Assert.Equal(New String() {"Error loading instruments file:" & vbCrLf & Missing & vbCrLf}, Seen.ToArray)
     End Sub
@@ -131,7 +121,7 @@ Public Class SynthTests
             Next
         Finally
             Inst.Free()
-            StopAudio()
+            RestartAudio(Nothing)
         End Try
         Dim s() As Double = ReadLeft(OutWav)
         Dim Parts As List(Of Integer()) = SoundingParts(s)
@@ -149,7 +139,7 @@ Public Class SynthTests
             Global_MidiObj.msgNoteOn(Midi_Class.PercussionChannelID, 38, 127)
             Thread.Sleep(500)
         Finally
-            StopAudio()
+            RestartAudio(Nothing)
         End Try
         Dim Parts As List(Of Integer()) = SoundingParts(ReadLeft(OutWav))
         Assert.Single(Parts)
@@ -200,7 +190,7 @@ Public Class SynthTests
             Assert.Equal(1, Global_Synth.GetDLSList.Count)
         Finally
             frm.Close()
-            StopAudio()
+            RestartAudio(Nothing)
             File.Delete(Extra)
         End Try
     End Sub

@@ -54,11 +54,8 @@ Public Class TabEditorTests
             Folder = Path.Combine(Path.GetTempPath(), "selviZo.TabTests." & Process.GetCurrentProcess().Id)
             Directory.CreateDirectory(Folder)
         End If
-        If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
         WavPath = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", WavPath)
-        Global_MidiObj = New Midi_Class
-        InitAudio(0)
+        RestartAudio(WavPath)
     End Sub
 
     Public Sub New()
@@ -66,8 +63,7 @@ Public Class TabEditorTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        UnloadAudio()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Nothing)
+        RestartAudio(Nothing)
     End Sub
 
     Private Function MakeFile(ByVal Name As String, ByVal Text As String) As String

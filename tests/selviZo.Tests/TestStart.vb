@@ -31,6 +31,34 @@ Public Module TestStart
     End Sub
 
     ''' <summary>
+    ''' The sound as the main window's Load starts it, unless it runs, and the help window it makes.
+    ''' </summary>
+    Public Sub EnsureAudio()
+        EnsureStarted()
+        If Global_Synth Is Nothing Then InitAudio(0)
+        If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+    End Sub
+
+    ''' <summary>
+    ''' Starts the sound again with the output device writing to OutWav (Nothing: discarded).
+    ''' </summary>
+    Public Sub RestartAudio(ByVal OutWav As String)
+        StopAudio()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", OutWav)
+        EnsureAudio()
+    End Sub
+
+    ''' <summary>
+    ''' Stops the sound as the exit does, and leaves a fresh channel table as at program start.
+    ''' </summary>
+    Public Sub StopAudio()
+        EnsureStarted()
+        If Global_Synth IsNot Nothing Then UnloadAudio()
+        Global_Synth = Nothing
+        Global_MidiObj = New Midi_Class
+    End Sub
+
+    ''' <summary>
     ''' Lets the window messages run for Ms milliseconds, or until Done returns True.
     ''' </summary>
     Public Sub Pump(ByVal Ms As Integer, Optional ByVal Done As Func(Of Boolean) = Nothing)
