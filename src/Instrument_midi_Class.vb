@@ -89,6 +89,9 @@ Public Class Instrument_midi_Class
 
 
     Public Sub RequestPatch(ByVal PatchID As Integer)
+        ' A patch the synth does not know (0: the instrument has none) gets the fallback patch.
+        Dim wInstINFO As DLS.DLS_Synth.InstrumentList_Struct
+        If Not MidiOBJ.SynthOBJ.GetInstrument_INFO(PatchID, wInstINFO) Then PatchID = MidiOBJ.SynthOBJ.GetInstrument_ID_byPatchN(0, 26, False, "", False)
         ' Notes are stopped before the channel is released, so none keep sounding on a channel
         ' that may be handed elsewhere.
         MuteActiveNotes()

@@ -171,6 +171,10 @@ Public Class ctrlAutomatedFretboard
 #End Region
 #End Region
 
+    Private Sub ctrlAutomatedFretboard_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        selviZo.MessageClasses.MsgManager.RemoveHandler(MsgHandler)
+    End Sub
+
     Private Sub MsgHandler_MessageReceived(ByVal Msg As selviZo.MessageClasses.Messages) Handles MsgHandler.MessageReceived
         ' If both stored IDs can still be found, the fretboard takes the instrument again (Setup
         ' replaces the objects) and the Changed events are raised again so listeners refresh.

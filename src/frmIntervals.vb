@@ -278,12 +278,12 @@ ProssimoLabel:
                 Next
                 If finddadur Then
                     If SelectedMode = IntervalTypeENUM.Ascending Then
-                        ' The note plays from MIDI note 60 shifted by the interval's half steps
-                        ' and does not use the root. For example, HSteps 7 gives 67 ascending and
-                        ' 53 descending.
-                        notanumericoclikado = 60 + selinterval.HSteps
+                        ' The note plays from the root above MIDI note 60 shifted by the interval's
+                        ' half steps. For example, root D (2) and HSteps 4 give 66 ascending and 58
+                        ' descending.
+                        notanumericoclikado = 60 + SelectedNote + selinterval.HSteps
                     Else
-                        notanumericoclikado = 60 - selinterval.HSteps
+                        notanumericoclikado = 60 + SelectedNote - selinterval.HSteps
                     End If
                     'Play interval
                     Interval_ClickedInterval = selinterval

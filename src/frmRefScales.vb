@@ -228,7 +228,10 @@ Public Class frmRefScales
                 Case MsgBoxResult.Yes
                     Dim N As String
                     N = StrConv(InputBox(GetCaption("frmRefScales.Message7", "Scale name:"), GetCaption("frmRefScales.Message8", "Save scale"), ComboBox2.Text), VbStrConv.ProperCase)
-                    If N <> "" Then
+                    Dim A As String = ""
+                    If ScaleExists(N, A) AndAlso CType(ScalesCollection(A), ScaleClass).isSafe Then
+                        MsgBox(GetCaption("frmRefScales.Message10", "This is a standard scale.") + vbCrLf + GetCaption("frmRefScales.Message11", "Please save using a different name"), MsgBoxStyle.Exclamation)
+                    ElseIf N <> "" Then
                         SaveCurrentScale(N)
                     End If
                     Return True

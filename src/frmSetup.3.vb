@@ -76,7 +76,7 @@ Partial Public Class frmSetup
 
     Private Sub Util_Tuning_SaveChanges()
         If FLAG_TuningChanged = True Then
-            If MsgBox((MultiLNG_Class.GetCaption("frmSetup.Message36", "Save changes to selected tuning ?", "", "", "", "") & vbNewLine) + ComboBox4.SelectedItem, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+            If MsgBox((MultiLNG_Class.GetCaption("frmSetup.Message36", "Save changes to selected tuning ?", "", "", "", "") & vbNewLine) + ComboBox4.SelectedItem.ToString, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                 ' The save reads the name from ComboBox4.Text and ignores both arguments, so
                 ' Nothing is passed.
                 TuningSave_Click(Nothing, Nothing)
@@ -89,7 +89,7 @@ Partial Public Class frmSetup
             Dim _r As DialogResult
             Try
                 ' Any failure building or showing the prompt counts as No.
-                _r = MsgBox((MultiLNG_Class.GetCaption("frmSetup.Message37", "Save changes to selected instrument ?", "", "", "", "") & vbNewLine) + ComboBox1.SelectedItem, MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
+                _r = MsgBox((MultiLNG_Class.GetCaption("frmSetup.Message37", "Save changes to selected instrument ?", "", "", "", "") & vbNewLine) + ComboBox1.SelectedItem.ToString, MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
             Catch ex As Exception
                 _r = DialogResult.No
             End Try
@@ -97,7 +97,7 @@ Partial Public Class frmSetup
             If _r = DialogResult.Yes Then
                 ' Put the selected name in the text box, because the save routine saves under that
                 ' text.
-                ComboBox1.Text = ComboBox1.SelectedItem
+                ComboBox1.Text = ComboBox1.SelectedItem.ToString
                 Call SaveInstrument_Click(Nothing, Nothing)
             End If
         End If

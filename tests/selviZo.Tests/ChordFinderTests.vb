@@ -4,6 +4,8 @@ Public Class ChordFinderTests
     Public Sub NotesInGiveMatchingChordNames()
         EnsureStarted()
         Using frm As New frmChordFinder
+            If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+            frm.Show()
             Dim Results As ListBox = frm.ListBox1
             frm.TextBox1.Text = "C E G"
             Dim Names As List(Of String) = Results.Items.Cast(Of Object).Select(Function(x) x.ToString).ToList
