@@ -155,7 +155,7 @@ Public Class frmKeySignatures
             NumeralLabel.GetLabel(I).Text = Numerals(I)
         Next
 
-        Array.Clear(CurrentChords, 0, CurrentChords.GetUpperBound(0) + 1 + (CurrentChords.GetUpperBound(1) + 1))
+        Array.Clear(CurrentChords, 0, CurrentChords.Length)
 
         Dim Ln As Integer = 0
         For Each Chord As ChordClass_WithNote In Chords

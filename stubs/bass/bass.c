@@ -211,8 +211,13 @@ static uint16_t rd16(const unsigned char *p) { return (uint16_t)(p[0] | p[1] << 
 static int load_wav(const char *path, uint64_t offset, uint64_t length, int *freq, int *nch,
                     unsigned char **data, size_t *len)
 {
-    FILE *f = fopen(path, "rb");
+    char name[4096];
+    FILE *f;
     unsigned char *buf, *p, *end;
+    /* Windows paths: "\\" separates folders as "/" does. */
+    snprintf(name, sizeof name, "%s", path);
+    for (char *q = name; *q; q++) if (*q == '\\') *q = '/';
+    f = fopen(name, "rb");
     long size;
     int fmt_ok = 0;
     if (!f) return BASS_ERROR_FILEOPEN;
