@@ -291,6 +291,7 @@ Public Class ToolsTests
             Dim Menu As ContextMenu = CType(GetType(frmIntervals).GetField("mnuNoteSelection", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Frm), ContextMenu)
             Menu.MenuItems(NotesEnum.A).PerformClick()
             Assert.Equal(NotesEnum.F, CType(Frm.ComboBox1.SelectedIndex, NotesEnum))
+            Pump(Frm.Timer1.Interval + 200)
             Frm.Close()
         End Using
     End Sub
