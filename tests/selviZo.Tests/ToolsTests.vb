@@ -231,8 +231,12 @@ Public Class ToolsTests
             Assert.Contains("G", Keys(0))
             Assert.DoesNotContain(Keys, Function(k) k.StartsWith("Match") AndAlso Not k.Contains(" G "))
 
+            ' Keys opens inside the main window; the main window is not shown here, so it opens on its own.
+            Dim Main As frmMain = Global_frmMain
+            Global_frmMain = Nothing
             Frm.ListBox1.SelectedIndex = 0
             Raise(Frm.ListBox1, "OnDoubleClick", EventArgs.Empty)
+            Global_frmMain = Main
             Pump(50)
             Dim Keys2 As frmKeySignatures = Application.OpenForms.OfType(Of frmKeySignatures).Last
             Assert.Equal("G", Keys2.ComboBox1.Text)
