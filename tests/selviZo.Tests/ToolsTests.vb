@@ -6,6 +6,7 @@ Imports System.Reflection
 ''' opens a window, gives it input and reads what it shows, plays or keeps.
 ''' </summary>
 Public Class ToolsTests
+    Implements IDisposable
 
 #Region "Helpers"
 
@@ -17,13 +18,19 @@ Public Class ToolsTests
         Return Frm
     End Function
 
+    ' Each test starts the program's audio afresh into its own WAV file and frees it at the end.
     Private Shared Sub StartAudio()
         EnsureStarted()
-        If Global_Synth Is Nothing Then
-            If Environment.GetEnvironmentVariable("SELVIZO_AUDIO_OUT") = "" Then Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Path.Combine(Path.GetTempPath(), "selviZo.ToolsTests." & Process.GetCurrentProcess().Id & ".wav"))
-            InitAudio(0)
-        End If
+        If Global_Synth IsNot Nothing Then UnloadAudio()
+        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Path.GetTempFileName())
+        Global_MidiObj = New Midi_Class
+        InitAudio(0)
         If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Global_Synth IsNot Nothing Then UnloadAudio()
+        Global_Synth = Nothing
     End Sub
 
     Private Shared Sub Pump(ByVal ms As Integer)
