@@ -31,6 +31,7 @@ Public Class ToolsTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If Global_Synth IsNot Nothing Then UnloadAudio()
         Global_Synth = Nothing
+        Global_MidiObj = New Midi_Class
     End Sub
 
     Private Shared Sub Pump(ByVal ms As Integer)
@@ -418,6 +419,8 @@ Public Class ToolsTests
             Assert.Equal(LeftHanded, Settings.AppSettings.Global.LeftHandedFretboard)
             Assert.False(Settings.AppSettings.Global.JamBandinsideMDI)
             Assert.Equal(UseMidiDevice, Settings.AppSettings.NextRun_Audio.UseDxMidi)
+            Settings.AppSettings.Global.LeftHandedFretboard = Not LeftHanded
+            Settings.AppSettings.Global.JamBandinsideMDI = True
             Frm.Close()
         End Using
 
