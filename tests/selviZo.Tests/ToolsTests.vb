@@ -20,18 +20,11 @@ Public Class ToolsTests
 
     ' Each test starts the program's audio afresh into its own WAV file and frees it at the end.
     Private Shared Sub StartAudio()
-        EnsureStarted()
-        If Global_Synth IsNot Nothing Then UnloadAudio()
-        Environment.SetEnvironmentVariable("SELVIZO_AUDIO_OUT", Path.GetTempFileName())
-        Global_MidiObj = New Midi_Class
-        InitAudio(0)
-        If Global_frmHelp Is Nothing Then Global_frmHelp = New frmHelp
+        RestartAudio(Path.GetTempFileName())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Global_Synth IsNot Nothing Then UnloadAudio()
-        Global_Synth = Nothing
-        Global_MidiObj = New Midi_Class
+        StopAudio()
     End Sub
 
     Private Shared Sub Pump(ByVal ms As Integer)
