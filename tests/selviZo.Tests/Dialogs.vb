@@ -37,7 +37,7 @@ Public Module Dialogs
         Next
     End Sub
 
-    Private Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+    Public Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
 

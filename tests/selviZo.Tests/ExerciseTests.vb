@@ -7,10 +7,6 @@ Imports selviZo.Exercises
 ''' </summary>
 Public Class ExerciseTests
 
-    Private Shared Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
-        Return Parent.Controls.Cast(Of Control).SelectMany(Function(C) {C}.Concat(AllControls(C)))
-    End Function
-
     ' The form the manager's link label opens (its click hands GetExerciseForm(Tag) to frmMain).
     Private Shared Function OpenFromManager(ByVal Name As String) As frmExTemplate
         EnsureAudio()

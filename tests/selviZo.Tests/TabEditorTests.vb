@@ -81,14 +81,6 @@ Public Class TabEditorTests
         Return frm
     End Function
 
-    Private Shared Sub Pump(ByVal ms As Integer)
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Loop While sw.ElapsedMilliseconds < ms
-    End Sub
-
     Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         Dim l As New List(Of Control)
         For Each ch As Control In c.Controls

@@ -27,14 +27,6 @@ Public Class ToolsTests
         StopAudio()
     End Sub
 
-    Private Shared Sub Pump(ByVal ms As Integer)
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Loop While sw.ElapsedMilliseconds < ms
-    End Sub
-
     ''' <summary>
     ''' A choice in a drop-down list, committed as a user's click commits it.
     ''' </summary>
