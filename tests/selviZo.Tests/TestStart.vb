@@ -14,6 +14,9 @@ Public Module TestStart
         Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "selviZo.Tests." & Process.GetCurrentProcess().Id)
         IO.Directory.CreateDirectory(Folder)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder)
+        ' Mono's file dialogs open on the desktop folder and stop on a warning box when it is missing.
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", IO.Path.Combine(Folder, "Desktop"))
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         SettingsFolder = IO.Path.Combine(Folder, "selviZo")
         Using T As New Timer With {.Interval = 50}
             AddHandler T.Tick, Sub()
