@@ -1005,6 +1005,8 @@ Public Class DPatternEditorControl
         Y = util_GetY_FromSoundN(ModInfo.HitSound) + 1
 
         Dim wOldEdit As EditModeEnum = CurMode
+        ' HitShapeCol is filled by Draw; the editor may be hidden or resized since it was painted.
+        If grafx IsNot Nothing Then Draw(grafx.Graphics)
 
         Select Case ModInfo.ModType
             Case DrumPattern_ModType.Add

@@ -337,6 +337,30 @@ Public Class MidiBandTests
     End Sub
 
     <Fact>
+    Public Sub SmallViewEditModeDeletesTheRightClickedHitWhileTheEditorIsHidden()
+        Dim frm = OpenBand()
+        Try
+            AddChords(frm, "0:Major", "7:Major")
+            ShowTabOf(frm, frm.btnDrumPattern_SelChord)
+            ' The pattern editor was drawn at the first size only.
+            frm.Width += 200
+            frm.btnSmallView_Edit.PerformClick()
+            Dim View As ctrlMidiBand_SmallList = frm.EventListSmallView
+            View.DrawToBitmap(New Drawing.Bitmap(View.Width, View.Height), View.ClientRectangle)
+            ' The second chord's snare on beat 4, as the small view shows it.
+            Dim Area As Object = CType(PrivateField(View, "EventAreaCol"), Collections.IEnumerable).Cast(Of Object).First(Function(a) a.wEvent Is Chords(frm)(1))
+            Dim Hit As Object = CType(Area.DPattern_Hits, Collections.IEnumerable).Cast(Of Object).First(Function(h) h.HitTime = 3 AndAlso h.HitSound = 38)
+            Dim Before As List(Of String) = Hits(ReadPattern(IO.File.ReadAllText(PatternPath(Project(frm).DrumsSettings.DrumsPattern_FileName)))).ToList
+            Dim At As Rectangle = Hit.wRect
+            GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(View, New Object() {New MouseEventArgs(MouseButtons.Right, 1, At.X + 1, At.Y + 1, 0)})
+            Before.Remove(Before.First(Function(h) h.StartsWith("3/38/")))
+            Assert.Equal(Before, Hits(ReadPattern(frm.DPatternEditorControl1.GetXMLString())))
+        Finally
+            CloseBand(frm)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SaveAsExportsTheSongToMidiAndAudioWithRepeatsAndCountIn()
         Dim MidiPath As String = TempFile("song.mid")
         Dim AudioPath As String = TempFile("song.wma")
