@@ -429,8 +429,7 @@ Module NotesStuffModule
         Next
 
         ' Falls back to the instrument's "Standard" tuning, then any tuning of that instrument,
-        ' then TuningCollection(1), the first item, since Collection is one-based; that last step
-        ' throws when the collection is empty. The recursive call passes False, so it recurses
+        ' then the eight-string Global_SafeTuning. The recursive call passes False, so it recurses
         ' only once.
         If ReturnStandardIfNotFound Then
             Dim tmpTuningOBJ As Instrument_Tuning_Class = GetInstrumentTuning_ByID("Standard", InstrumentID, False)
@@ -439,7 +438,7 @@ Module NotesStuffModule
                     If LCase(wTuningOBJ.InstrumentID) = LCase(InstrumentID) Then Return wTuningOBJ
                 Next
                 'no tuning can be found for InstrumentID instrument, probably instrument load failed
-                Return CType(TuningCollection(1), Instrument_Tuning_Class)
+                Return Global_SafeTuning
             End If
             Return tmpTuningOBJ
         Else

@@ -233,6 +233,9 @@ Public Class frmExTemplate
 
         CheckAnswer = False
 
+        SyncLock ThreadLock
+            PendingMidiNotes.Clear()
+        End SyncLock
         MuteActiveNotes()
 
         ' Answers are compared by their ToString text, so CorrectAnswer must be set (not Nothing)
@@ -355,7 +358,7 @@ Public Class frmExTemplate
     End Sub
     Declare Function PlaceLabelAd Lib "Insoft32.dll" (ByVal parent As IntPtr, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer) As Boolean
 
-    Private Sub frmExTemplate_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmExTemplate_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Shown
 
         Dim tmp As Integer = 0
 

@@ -79,7 +79,9 @@ Public Class frmMain
 
         Global_frmHelp = New frmHelp
         Global_frmHelp.MdiParent = Me
-        If AppSettings.FormsSettings.GetValue("frmHelp", "Visible") = "True" Then Global_frmHelp.Show()
+        ' Shown once so its Load restores the saved settings, hidden again unless it was visible.
+        Global_frmHelp.Show()
+        If AppSettings.FormsSettings.GetValue("frmHelp", "Visible") <> "True" Then Global_frmHelp.Hide()
 
         Dim Banner As New frmJamPlayBanner
         Banner.MdiParent = Me

@@ -27,7 +27,7 @@ Public Class frmScaleAnalyzer
                 Dim old As String = ComboBox2.Text
                 ComboBox2.Items.Clear()
                 For Each sc As ScaleClass In ScalesCollection
-                    ComboBox2.Items.Add(New StringObjClass(sc.TranslatedName, sc.Name))
+                    If sc.TotalNotes = 7 Then ComboBox2.Items.Add(New StringObjClass(sc.TranslatedName, sc.Name))
                 Next
                 ComboBox2.Text = old
         End Select

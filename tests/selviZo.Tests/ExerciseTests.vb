@@ -114,6 +114,45 @@ Public Class ExerciseTests
         End Using
     End Sub
 
+    <Theory>
+    <InlineData("frmEx_FretboardNotes")>
+    <InlineData("frmEx_FretboardNotes2")>
+    <InlineData("frmEx_FretboardNotes_Guitar")>
+    <InlineData("frmEx_Intervals1")>
+    <InlineData("frmEx_Keys1")>
+    <InlineData("frmEx_Scales1")>
+    <InlineData("frmEx_Scales2")>
+    <InlineData("frmExEarTraining_ChordTypes1")>
+    <InlineData("frmExEarTraining_Fretboard")>
+    <InlineData("frmExEarTraining_FretboardNotes_Guitar")>
+    <InlineData("frmExEarTraining_Intervals1")>
+    <InlineData("frmExEarTraining_KeyChords")>
+    <InlineData("frmExEarTraining_Scales1")>
+    Public Sub ExerciseOpensWithStartRepeatHelpAndScoreInsideTheWindow(ByVal Name As String)
+        Using Frm As frmExTemplate = OpenFromManager(Name)
+            For Each C As Control In {Frm.BtnRUN, Frm.btnRepeat, Frm.BtnHelp, Frm.Label1, Frm.Label2, Frm.Label3}
+                Assert.True(Frm.ClientRectangle.Contains(C.Bounds), C.Name & " " & C.Bounds.ToString & " outside " & Frm.ClientSize.ToString)
+            Next
+            Frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnswerGivenWhileTheQuestionIsReplayedDropsItsQueuedNotes()
+        Using Frm As frmExTemplate = OpenFromManager("frmExEarTraining_Scales1")
+            Dim Scales As CheckedListBox = AllControls(Frm.TabPage1).OfType(Of CheckedListBox).First(Function(C) C.Name = "CheckedListBox2")
+            Scales.SetItemChecked(0, True) : Scales.SetItemChecked(1, True)
+            Frm.BtnRUN.PerformClick()
+            Answer(Frm, False)
+            Dim Queued As List(Of frmExTemplate.MidiNote_Class) = CType(Field(Frm, "PendingMidiNotes"), List(Of frmExTemplate.MidiNote_Class)).ToList
+            Assert.NotEmpty(Queued)
+            Answer(Frm, True)
+            Assert.Empty(CType(Field(Frm, "PendingMidiNotes"), List(Of frmExTemplate.MidiNote_Class)).Intersect(Queued))
+            Frm.BtnRUN.PerformClick()
+            Frm.Close()
+        End Using
+    End Sub
+
     Private Shared Sub WriteWav(ByVal Path As String, ByVal ParamArray Parts As Double())
         ' Parts are (frequency, seconds) pairs; frequency 0 is silence.
         Dim Samples As New List(Of Short)

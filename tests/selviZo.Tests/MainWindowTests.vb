@@ -50,7 +50,9 @@ Public Class MainWindowTests
         Assert.Contains("frmWizard", Dialogs)
         Assert.False(Settings.AppSettings.Global.FirstRun)
         Assert.NotNull(Global_Synth)
-        Assert.NotNull(Global_frmHelp)
+        ' Help starts hidden, with its settings loaded: "Update to window" is on at a first start.
+        Assert.False(Global_frmHelp.Visible)
+        Assert.True(Global_frmHelp.CheckBox1.Checked)
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) TypeOf f Is frmSplash)
 
         ' Every menu entry opens its window.

@@ -122,6 +122,43 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub ChordsWindowDrawsAndPlaysANewInstrumentThatHasNoTuningOfItsOwn()
+        Using Setup As frmSetup = Open(Of frmSetup)()
+            Setup.TrackBar1.Value = 7
+            Raise(Setup.TrackBar1, "OnScroll", EventArgs.Empty)
+            Setup.TabControl1.SelectedTab = Setup.TabPage1
+            Setup.ComboBox1.Text = "Untuned Seven"
+            Setup.Button2.PerformClick()
+            Setup.Button1.PerformClick()
+        End Using
+        Try
+            Using Frm As frmRefChords = Open(Of frmRefChords)()
+                Dim Chooser As ctrlAutomatedFretboard = Frm.CtrlAutomatedFretboard1
+                Chooser.GetType.GetMethod("UpdateMenuStrip", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Chooser, Nothing)
+                Dim Menu As ContextMenu = Chooser.GetType.GetField("_instMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Chooser)
+                Menu.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Untuned Seven").PerformClick()
+
+                ' C on the seventh string (B1 in the eight-string fallback tuning) is at fret 1.
+                Dim Board As ctrlFretboard = Chooser.CtrlFretboard1
+                Assert.Equal(New Integer() {NotesEnum.C, NotesEnum.E, NotesEnum.G}, Notes(Board))
+                Dim C As ctrlFretboard_Item_Class = Board.ItemList.Single(Function(I) I.FretObj.StringN = 7 AndAlso I.FretObj.FretN = 1)
+                Board.DrawToBitmap(New Bitmap(Board.Width, Board.Height), New Rectangle(0, 0, Board.Width, Board.Height))
+                Dim P As New Point(C.Rect.X + C.Rect.Width \ 2, C.Rect.Y + C.Rect.Height \ 2)
+                Quiet()
+                Dim S() As Single = Record(Sub()
+                                               Raise(Board, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0))
+                                               Raise(Board, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0))
+                                           End Sub)
+                Assert.True(Energy(S, 36) > 20 * Energy(S, 35))
+                Frm.Close()
+            End Using
+        Finally
+            DefaultInstrumentID = "Guitar (6 string)"
+            InstrumentsCollection.Remove(InstrumentsCollection.Cast(Of Instrument_Class).ToList.FindIndex(Function(I) I.ID = "Untuned Seven") + 1)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScaleBuilderSavesNewAndExistingNamesKeepsStandardScalesAndPlays()
         Using Frm As frmRefScales = Open(Of frmRefScales)()
             Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
@@ -207,6 +244,23 @@ Public Class ToolsTests
                 Choose(Frm.ComboBox2, Name)
                 Frm.Panel1.Refresh()
             Next
+            Frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScaleAnalyzerKeepsOnlySevenNoteScalesWhenAScaleIsSaved()
+        Using Frm As frmScaleAnalyzer = Open(Of frmScaleAnalyzer)()
+            Using Builder As New frmRefScales
+                Builder.Show()
+                Builder.ComboBox2.Text = "Test Scale"
+                Builder.Button1.PerformClick()
+                Builder.Close()
+            End Using
+            Dim Listed As List(Of ScaleClass) = Frm.ComboBox2.Items.Cast(Of StringObjClass).Select(Function(i) CType(ScalesCollection(i.Tag), ScaleClass)).ToList
+            Assert.Contains(Listed, Function(x) x.Name = "Test Scale")
+            Assert.All(Listed, Sub(x) Assert.Equal(7, x.TotalNotes))
+            ScalesCollection.Remove("Test Scale")
             Frm.Close()
         End Using
     End Sub
