@@ -79,6 +79,7 @@ Public Class AudioInputClass
                 InputStarted = True
             Else
                 InitErrorNumber = BASS_ErrorGetCode()
+                InputStarted = False
                 BASS_StreamFree(PushStream)
                 BASS_RecordFree()
             End If
@@ -192,9 +193,9 @@ Public Class AudioInputClass
             BASS_ChannelGetData(PushStream, fft, ReadFFT) 'read the FFT from the push stream
             Array.Clear(DataProcessed, 0, 10)
             CurInputCounter += 1
-            ' The mask keeps the counter between 0 and 415029. Readers only test it for inequality
+            ' The mask keeps the counter between 0 and 65535. Readers only test it for inequality
             ' with their last value.
-            CurInputCounter = CurInputCounter And 415029    'avoids the overflow by storing only the last X input events
+            CurInputCounter = CurInputCounter And &HFFFF    'avoids the overflow by storing only the last X input events
         End If
     End Sub
     ''' <summary>
@@ -203,7 +204,7 @@ Public Class AudioInputClass
     ''' </summary>
     Public Sub WaitForNewInput()
         GetCurrentData()
-        Do While PrevInputDataCounter = CurInputCounter
+        Do While InputStarted AndAlso PrevInputDataCounter = CurInputCounter
             Application.DoEvents()
             System.Threading.Thread.Sleep(10)
             GetCurrentData()
@@ -317,7 +318,7 @@ Public Class AudioInputClass
 
                     ' These cached values are what repeated calls return until the next block.
                     Current_PeakAvg = Avg
-                    Current_GlobalFrec = finalFreq
+                    Current_GlobalFrec = Freq
                     DataProcessed(0) = True
                     PrevInputDataCounter = CurInputCounter
                 End If

@@ -100,6 +100,21 @@ Public Class AudioTests
     End Sub
 
     <Fact>
+    Public Sub AudioInputReportsARecordingThatDoesNotStart()
+        Dim Setup As New AudioInputClass, Input As New AudioInputClass
+        WithAudio("SELVIZO_MIC_WAV", Path.Combine(Path.GetTempPath(), "no such input.wav"),
+                  Sub()
+                      Try
+                          Assert.False(Setup.SETUP_ChangeStartInput(-1))
+                          Assert.False(Input.StartInput(AudioInputClass.AudioInput_Mode.FrecDetection))
+                      Finally
+                          Input.CloseInput()
+                          Setup.CloseInput()
+                      End Try
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AudioInputSetupListsTheDevicesAndDrawsTheSpectrum()
         Dim frm As New frmAudioInputSetup
         WithAudio("SELVIZO_MIC_WAV", MakeToneWav(220),
