@@ -1,4 +1,6 @@
 Public Class ClockClass
+    ' A monotonic clock: Microsoft.VisualBasic.Timer restarts at midnight.
+    Private Shared ReadOnly Watch As Stopwatch = Stopwatch.StartNew()
     Private Paused As Boolean = True
     Private lSetTime As Double = 0
     Private sTime As Double
@@ -32,7 +34,7 @@ Public Class ClockClass
         If Paused = True Then
             ' Backdate the start so CurTime resumes at lSetTime. For example, 8 beats at 2 beats
             ' per second sets sTime 4 seconds before now.
-            sTime = Microsoft.VisualBasic.Timer - lSetTime / beatsPerSecond
+            sTime = Watch.Elapsed.TotalSeconds - lSetTime / beatsPerSecond
             Paused = False
         End If
     End Sub
@@ -43,7 +45,7 @@ Public Class ClockClass
     Public Sub SetTime(ByVal NewTime As Double)
         lSetTime = NewTime
 
-        If Paused = False Then sTime = Microsoft.VisualBasic.Timer - lSetTime / beatsPerSecond
+        If Paused = False Then sTime = Watch.Elapsed.TotalSeconds - lSetTime / beatsPerSecond
 
     End Sub
     Public ReadOnly Property CurTime() As Double
@@ -52,7 +54,7 @@ Public Class ClockClass
 
             If Paused = True Then Return lSetTime
 
-            cTime = Microsoft.VisualBasic.Timer
+            cTime = Watch.Elapsed.TotalSeconds
             Return (cTime - sTime) * beatsPerSecond
 
         End Get
