@@ -28,7 +28,7 @@ Namespace DLS
                             f.ReadData_Int32(tmp)
                             f.ReadData_Int32(Sample_ulTableIndex)
                             If tmp < 0 Then
-                                Sample_ulChannel = CUInt(2 ^ 32 - tmp)
+                                Sample_ulChannel = CUInt(2 ^ 32 + tmp)
                             Else
                                 Sample_ulChannel = CUInt(tmp)
                             End If
