@@ -20,7 +20,7 @@ Namespace DLS
             If SampleUsageInfo Is Nothing OrElse SampleUsageInfo.cSampleLoops = 0 Then Return
             Dim i As Integer
             With SampleUsageInfo
-                .ulLoopStart += 4
+                .ulLoopStart += 3
                 For i = 0 To 3
                     Data(.ulLoopStart + .ulLoopLength + i) = Data(.ulLoopStart + i)
                 Next
