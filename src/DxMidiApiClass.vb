@@ -108,7 +108,9 @@ Public Class DxMidiApiClass
     Public Sub Free()
         If dllInitialized Then
             Call dllFree()
+            dllInitialized = False
         End If
+        Initialized = False
     End Sub
 
 
@@ -136,18 +138,24 @@ Public Class DxMidiApiClass
     Public Function ActivateDevice(deviceI As Integer) As Boolean
         ' Initialize fills OutputDeviceInfo. Before that the array is Nothing and GetLowerBound
         ' throws.
-        If (deviceI < OutputDeviceInfo.GetLowerBound(0)) Or (deviceI > OutputDeviceInfo.GetUpperBound(0)) Then
+        If (deviceI < OutputDeviceInfo.GetLowerBound(0)) OrElse (deviceI > OutputDeviceInfo.GetUpperBound(0)) OrElse OutputDeviceInfo(deviceI).GUID Is Nothing Then
             Return False
         End If
 
         ' Only the first 16 bytes, the device GUID, are filled. The DLL is given the address of
         ' this buffer.
         Dim GUIDAddress As System.IntPtr = Marshal.AllocHGlobal(100)
-        Marshal.Copy(OutputDeviceInfo(deviceI).GUID, 0, GUIDAddress, 16)
+        Dim activateResult As Integer
+        Try
+            Marshal.Copy(OutputDeviceInfo(deviceI).GUID, 0, GUIDAddress, 16)
+            activateResult = dllActivateDevice(GUIDAddress.ToInt32)
+        Finally
+            Marshal.FreeHGlobal(GUIDAddress)
+        End Try
 
         ' A return of 0 means activation failed. The current device is then set to -1 rather than
         ' left at the previous index.
-        If dllActivateDevice(GUIDAddress.ToInt32) = 0 Then
+        If activateResult = 0 Then
             CurActivatedDevice = -1
             Return False
         Else
@@ -176,6 +184,7 @@ Public Class DxMidiApiClass
         ReDim OutputDeviceInfo(numDev)
 
         Marshal.Copy(MemoryAddress, arrBytes, 0, 10000)
+        Marshal.FreeHGlobal(MemoryAddress)
 
         Dim CurAddress As Integer
         Dim charCurCnt As Integer
