@@ -124,7 +124,7 @@ Public Class ChordCollection_CLASS
                         ' The value is taken from the original-case line, skipping "tuning" and
                         ' one separator character. TotalStrings counts the space-separated words:
                         ' "E A D G B E" gives 6.
-                        wChordCollection.Tuning = Trim(Right(istring0, Len(istring) - 7))
+                        wChordCollection.Tuning = Trim(Right(istring0, Math.Max(0, Len(istring) - 7)))
                         wChordCollection.TotalStrings = Split(wChordCollection.Tuning, " ").GetUpperBound(0) + 1
                     ElseIf Left(istring, 1) = "[" AndAlso Right(istring, 1) = "]" Then 'section declaration
                         ' A bracketed line switches mode only when it contains "chords" together
@@ -175,8 +175,7 @@ Public Class ChordCollection_CLASS
 
                                 ' The chord is kept only if all three parts were read. A failed
                                 ' part drops the whole line.
-                                If contin And i = 4 Then
-                                    wChord.CheckIntervals(wChordCollection.Tuning)
+                                If contin And i = 4 AndAlso (GetChordObj_FromType(wChord.ChordType) Is Nothing OrElse wChord.CheckIntervals(wChordCollection.Tuning)) Then
                                     wChordCollection.ChordsList.Add(wChord)
                                 End If
                             End If 'open chords
@@ -242,8 +241,7 @@ Public Class ChordCollection_CLASS
                                 Next 'q1
 
                                 ' A barre chord needs all five parts.
-                                If contin And i = 6 Then
-                                    wChord.CheckIntervals(wChordCollection.Tuning)
+                                If contin And i = 6 AndAlso (GetChordObj_FromType(wChord.ChordType) Is Nothing OrElse wChord.CheckIntervals(wChordCollection.Tuning)) Then
                                     wChordCollection.ChordsList.Add(wChord)
                                 End If
                             End If 'barred chords
@@ -348,11 +346,11 @@ Public Class FixedChord_Class
         ' For open shapes, the first numeric fret gives the root, and strings marked x before it
         ' are passed over.
         For chrpos As Integer = 0 To tmpFrets.Length - 1 Step step1
-            istr1 = Mid(tmpFrets, chrpos * step1 + 1, step1)
+            istr1 = Mid(tmpFrets, chrpos + 1, step1)
             If IsNumeric(istr1) Then
                 'base note found
                 ibaseNote_Distance = CInt(istr1)
-                inote_String = chrpos
+                inote_String = chrpos \ step1
                 Exit For
             End If
         Next
@@ -363,9 +361,9 @@ Public Class FixedChord_Class
             Dim tmpStr As String = ""
             Dim c As String 'character
             For chrpos As Integer = 0 To tmpFrets.Length - 1 Step step1
-                c = Mid(tmpFrets, chrpos * step1 + 1, step1)
+                c = Mid(tmpFrets, chrpos + 1, step1)
                 If Not IsNumeric(c) Then
-                    tmpStr += BarreStr(chrpos \ step1)
+                    tmpStr += BarreStr(chrpos \ step1).ToString().PadLeft(step1, "0"c)
                 Else
                     tmpStr += c
                 End If
@@ -392,7 +390,7 @@ Public Class FixedChord_Class
         ' Every sounding string must be a chord interval above the root. Muted strings are not
         ' checked.
         For chrpos As Integer = 0 To tmpFrets.Length - 1 Step step1
-            str1 = Mid(tmpFrets, chrpos * step1 + 1, step1)
+            str1 = Mid(tmpFrets, chrpos + 1, step1)
             If IsNumeric(str1) Then
                 jnote = CNote(notesInInversion(chrpos \ step1) + CInt(str1)) 'absolute instrument note
                 'distance
@@ -455,9 +453,9 @@ Public Class FixedChord_Class
 
         Dim step01 As Integer = 2
         Dim lmt As Integer = istrings * 2
-        ' Frets are read one character per string when FingerStr has one character per string,
+        ' Frets are read one character per string when FretStr has one character per string,
         ' otherwise two.
-        If Me.FingerStr.Length = istrings Then
+        If Me.FretStr.Length = istrings Then
             step01 = 1
             lmt = istrings
         End If
@@ -469,11 +467,11 @@ Public Class FixedChord_Class
                 ' In barre shapes, a non-numeric fret character takes the barre string's character
                 ' at the same position.
                 If Not IsNumeric(istr01) And Not Me.OpenChord Then
-                    istr01 = Mid(Me.BarreStr, tmpI \ step01, 1) 'strip multiple chars
+                    istr01 = Mid(Me.BarreStr, (tmpI + step01 - 1) \ step01, 1) 'strip multiple chars
                 End If
                 ' The arrays are 1-based. In one-character mode the first fret character fills the
                 ' highest index: with six strings, tmpI = 1 maps to 6.
-                Dim tmpIRev As Integer = istrings + 1 - (tmpI \ step01) '1-based
+                Dim tmpIRev As Integer = istrings + 1 - ((tmpI + step01 - 1) \ step01) '1-based
 
                 If IsNumeric(istr01) Then
                     Dim tmpI2 As Integer = CInt(istr01) + fix

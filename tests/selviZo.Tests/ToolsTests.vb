@@ -198,6 +198,28 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub CommonChordFileWithTwoCharacterFretsOrAnEmptyTuningLineLoads()
+        EnsureStarted()
+        Dim FilePath As String = Path.GetTempFileName()
+        Try
+            File.WriteAllLines(FilePath, {"tuning E A D G B E", "[Open chords]", "C xx0302000100 x32010", "[Barre chords]", "E 60 000000 xx020201xxxx 134211"})
+            Dim Chords As FixedChords.ChordCollection_CLASS = FixedChords.ChordCollection_CLASS.Create(FilePath)
+            Dim MidiNotes() As Integer = Nothing, Frets() As Integer = Nothing
+            Assert.True(Chords.GetChord(NotesEnum.C, "").GetMidiNotes(NotesEnum.C, "Guitar (6 string)", "Standard", MidiNotes, Frets))
+            Assert.Equal({0, 64, 60, 55, 52, 48, -1}, MidiNotes)
+            Assert.True(Chords.GetChord(NotesEnum.G, "").GetMidiNotes(NotesEnum.G, "Guitar (6 string)", "Standard", MidiNotes, Frets))
+            Assert.Equal({0, 67, 62, 59, 55, 50, 43}, MidiNotes)
+
+            File.WriteAllLines(FilePath, {"tuning", "[Open chords]", "C x32010 x32010"})
+            Dialogs.Answer("OK")
+            Assert.Null(FixedChords.ChordCollection_CLASS.Create(FilePath))
+            Assert.Equal(0, Dialogs.Unanswered)
+        Finally
+            File.Delete(FilePath)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CommonChordsShowsTheChosenShapeAndVariationAndStrums()
         Using Frm As frmCommonChords = Open(Of frmCommonChords)()
             Dim Board As ctrlFretboard = Frm.CtrlAutomatedFretboard1.CtrlFretboard1
