@@ -161,7 +161,7 @@ Public Class Instrument_midi_Class
     Public Property InstrumentID() As String
         Get
             If wInstrument Is Nothing Then Return ""
-            InstrumentID = wInstrument.LastTuningID
+            InstrumentID = wInstrument.ID
         End Get
         Set(ByVal Value As String)
             wInstrument = GetInstrument_ByID(Value, False)
