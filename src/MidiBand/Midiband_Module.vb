@@ -32,7 +32,7 @@ Public Class Project_Class
     End Function
 
     Public Shared Function LoadProject(ByVal FilePath As String, ByRef wProject As Project_Class) As Boolean
-        Dim reader As System.Xml.XmlReader
+        Dim reader As System.Xml.XmlReader = Nothing
         Dim CurrDrumPatternFilename As String
         If File.Exists(FilePath) = True Then
             Try
@@ -71,6 +71,7 @@ Public Class Project_Class
             Catch ex As Exception
                 ' Any read or format error returns False; if it happens after deserialization, the
                 ' caller's project has already been replaced.
+                If reader IsNot Nothing Then reader.Close()
                 Return False
             End Try
         Else
@@ -118,8 +119,8 @@ Public Class Project_Class
     ''' The changed flag and file name are updated only after a successful write.
     ''' </summary>
     Public Function SaveProject(ByVal FilePath As String) As Boolean
+        Dim objWriter As System.Xml.XmlWriter = Nothing
         Try
-            Dim objWriter As System.Xml.XmlWriter
             Dim objSettings As New Xml.XmlWriterSettings
 
             objSettings.Indent = True
@@ -135,6 +136,12 @@ Public Class Project_Class
 
             Return True
         Catch ex As Exception
+            If objWriter IsNot Nothing Then
+                Try
+                    objWriter.Close()
+                Catch
+                End Try
+            End If
             Return False
         End Try
     End Function
@@ -207,8 +214,8 @@ Public Class Event_Class
                 Return Me.DrumsPattern
             Else
 
-                Dim RetVal As String
                 Dim REString As String = MultiLNG_Class.GetCaption("ctrlMidiBand_Event.Message16", "- Repeat Previous")
+                Dim RetVal As String = REString
 
                 Dim EventIndex As Integer = Me.wProject.GetEventIndex(Me.ID)
                 Dim StartBeatN As Double
@@ -297,12 +304,14 @@ Public Class Event_Class
     End Sub
     Public Sub New(ByVal OwnerProject As Project_Class, ByVal ID As UInteger)
         ' An ID of 0 draws the next value from the shared counter.
-        If ID = 0 Then Event_Class.IDCounter += 1 : Me.ID = IDCounter
+        If ID = 0 Then Event_Class.IDCounter += 1 : ID = IDCounter
+        Me.ID = ID
         Me.wProject = OwnerProject
     End Sub
 
     Public Sub New(ByVal OwnerProject As Project_Class, ByVal BeatPos As Double, ByVal Length As Double, ByVal ID As UInteger)
-        If ID = 0 Then Event_Class.IDCounter += 1 : Me.ID = IDCounter
+        If ID = 0 Then Event_Class.IDCounter += 1 : ID = IDCounter
+        Me.ID = ID
         Me.Length = Length
         Me.BeatPos = BeatPos
         Me.wProject = OwnerProject
