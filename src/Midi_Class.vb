@@ -129,7 +129,7 @@ Public Class Midi_Class
                 tmpExistingInfo.PatchID = PatchID
             End If
         ElseIf ChannelID = Midi_Class.PercussionChannelID Then
-            wSynthOBJ.msgSetInstrument(Midi_Class.PercussionChannelID, PatchID)
+            pvSetChannelPatch(Midi_Class.PercussionChannelID, PatchID)
         End If
 
     End Sub
@@ -379,6 +379,7 @@ Public Class Midi_Class
                         Exit For
                     Else
                         tmpNewlyFreedChannel.MapToChannelN = X
+                        Me.pvSetChannelPatch(X, tmpNewlyFreedChannel.PatchID)
                     End If
                     Exit For
                 End If
