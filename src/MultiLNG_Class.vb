@@ -77,6 +77,7 @@ Public Class MultiLNG_Class
 
         For Each wCaption As Captions_Class In Captions
             If wCaption.ControlName = ControlName Then
+                If wCaption.ControlText Is Nothing Then Exit For
                 StrVal = Replace(wCaption.ControlText, "%1", Par1)
                 StrVal = Replace(StrVal, "%2", Par2)
                 StrVal = Replace(StrVal, "%3", Par3)
@@ -159,11 +160,11 @@ Public Class MultiLNG_Class
 
         ''' <summary>
         ''' The text is parts joined by + outside double quotes: quoted parts are literal, the rest
-        ''' are other caption names. Unknown names add nothing. At most 11 parts fit in Elements.
+        ''' are other caption names. Unknown names add nothing. Elements grows as parts are found.
         ''' </summary>
         Public Function ResolveReferences(ByRef ResolvedText As String, ByVal ResolvingVars As Stack(Of String)) As Boolean
-            ' Only the top-level caption's name is on the stack, so a chain that leads back to it
-            ' fails.
+            ' Every caption being resolved has its name on the stack, so a chain that leads back to
+            ' any of them fails.
             If Not ResolvingVars Is Nothing AndAlso ResolvingVars.Contains(LCase(ControlName)) = True Then
                 Return False
             End If
@@ -182,6 +183,7 @@ Public Class MultiLNG_Class
                     inString = Not inString
                 End If
                 If inString = False And Schar = "+" Then
+                    If NElements > Elements.GetUpperBound(0) Then ReDim Preserve Elements(NElements)
                     Elements(NElements) = Trim(TempS)
                     NElements += 1
                     TempS = ""
@@ -191,6 +193,7 @@ Public Class MultiLNG_Class
             Next
 
             If TempS <> "" Then
+                If NElements > Elements.GetUpperBound(0) Then ReDim Preserve Elements(NElements)
                 Elements(NElements) = Trim(TempS)
                 NElements += 1
             End If
@@ -213,6 +216,8 @@ Public Class MultiLNG_Class
                     ' The stack is created only when a reference appears and is popped at the end.
                     If ResolvingVars Is Nothing Then
                         ResolvingVars = New Stack(Of String)
+                    End If
+                    If mPushed = False Then
                         ResolvingVars.Push(LCase(ControlName))
                         mPushed = True
                     End If

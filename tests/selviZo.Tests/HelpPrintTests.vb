@@ -126,6 +126,21 @@ Public Class HelpPrintTests
     End Sub
 
     <Fact>
+    Public Sub CaptionFileWithALongJoinAndAReferenceLoopLoads()
+        EnsureStarted()
+        Dim FilePath As String = Path.GetTempFileName()
+        Try
+            File.WriteAllLines(FilePath, {"t.Long = ""a""+""b""+""c""+""d""+""e""+""f""+""g""+""h""+""i""+""j""+""k""+""l""", "t.A = t.B", "t.B = t.C", "t.C = t.B"}, Text.Encoding.GetEncoding(1252))
+            MessagesDuring(Sub() MultiLNG_Class.LoadCaptions(FilePath))
+            Assert.Equal("abcdefghijkl", MultiLNG_Class.GetCaption("t.Long", "?", "", "", "", ""))
+            Assert.Equal("default", MultiLNG_Class.GetCaption("t.A", "default", "", "", "", ""))
+        Finally
+            MultiLNG_Class.LoadCaptions("")
+            File.Delete(FilePath)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RegisterWithEmptyOrWrongKeySaysInvalidKeyKeepsTheDialogAndWritesNoFile()
         EnsureStarted()
         Dim RegFile As String = util_Class.GetPath(Global.selviZo.My.Settings.SettingsPath, "reg.dat")
