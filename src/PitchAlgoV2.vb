@@ -513,9 +513,9 @@ Public Class PitchAlgoV2
     'we could try gating signal under -40db if this is the case
 
     Public Function GetFreqBandSHORT(ByRef Buffer() As Short, ByRef BufferAVG As Double) As Double
-        ' The loop covers 4097 samples (0 To BufferSizeSamples), so Buffer must hold at least that
+        ' The loop covers BufferSizeSamples samples, so Buffer must hold at least that
         ' many. Dividing by 32768 maps Short to [-1, 1).
-        For I As Integer = 0 To BufferSizeSamples
+        For I As Integer = 0 To BufferSizeSamples - 1
             BufferFloat(I) = Buffer(I) / 32768
         Next
         Return GetFreqBand(BufferFloat, BufferAVG)
