@@ -25,7 +25,8 @@ Public Class PitchCorrelation
             StartI = 0 : BufferLength = BufferLength * SpeedFactor : EndI = BufferLength
         Else
             ReDim DiffBufferL(BufferLength - 1)
-            Array.Copy(BufferLowPass, DiffBufferL, BufferLength)
+            Array.Copy(BufferLowPass, StartI, DiffBufferL, 0, BufferLength)
+            StartI = 0 : EndI = BufferLength
         End If
 
 
@@ -55,8 +56,8 @@ Public Class PitchCorrelation
         '                    previous calcs were wrong by this factor
         'that formula is no longer used
 
-        Dim SectionLength As Integer = ((44100 * SpeedFactor) / MinFreq) / 1#
-        ' SectionLength is one period of MinFreq at 44100 samples per second; for example, 80 Hz
+        Dim SectionLength As Integer = ((SampleRate * SpeedFactor) / MinFreq) / 1#
+        ' SectionLength is one period of MinFreq at SampleRate; for example, 80 Hz at 44100 Hz
         ' gives 551 samples. The section is centred on the highest sample so it spans a full cycle
         ' around the peak.
         Dim SStartI As Integer = (MaxValueI - SectionLength \ 2)
@@ -83,7 +84,7 @@ Public Class PitchCorrelation
             Dim sdiff As Double = 0
             Dim SI As Integer = i
             For k = SStartI To SFinishI
-                sdiff = DiffBufferL(k) - DiffBufferL(SI)
+                sdiff += Math.Abs(DiffBufferL(k) - DiffBufferL(SI))
                 SI += 1
             Next
             DiffBLR(i - StartI) = CSng(sdiff)
@@ -113,6 +114,7 @@ Public Class PitchCorrelation
 
         'Find the closest cycles-----------------------------------------------------------------
         Dim Distance As Double = ScanCorrelationDist(DiffBLR, SampleRate * SpeedFactor, MinFreq, MaxFreq, wBufferLength)
+        If Distance <= 0 Then Return 0.0#
         ' Distance is a period in samples; for example, 441 at 44100 Hz gives 100 Hz.
         Return SampleRate * SpeedFactor / Distance
     End Function
@@ -624,7 +626,7 @@ LabelTolerance:
         Dim FoundSimilar As Boolean
         Do
             FoundSimilar = False
-            For i As Integer = iOLD To PeakList.Count - 1
+            For i As Integer = iOLD + 1 To PeakList.Count - 1
                 If isNear(PeakList(i).SamplePos - wDistance, previous, 5) Then
                     CycleList.Add(i)
                     previous = PeakList(i).SamplePos : iOLD = i : FoundSimilar = True
@@ -780,6 +782,8 @@ LabelTolerance:
         dbg_DrawWaveForm(g, buffer, dbg_StartI, dbg_EndI)
         fname = Replace(fname, "*", strNum & "-" & Math.Round(AvgFreq, 2))
         NewBitmap.Save(fname)
+        g.Dispose()
+        NewBitmap.Dispose()
 
     End Sub
     Private Sub dbg_DrawWaveForm(ByVal g As Graphics, ByRef buffer() As Single, ByVal dbg_StartI As Integer, ByVal dbg_EndI As Integer)
