@@ -44,7 +44,9 @@ Public Class Instrument_VisualSetup_Class
             For I As Integer = SrcObj.StringColorArray.GetLowerBound(0) To SrcObj.StringColorArray.GetUpperBound(0)
                 StringColorArray(I) = SrcObj.StringColorArray(I)
             Next
+        End If
 
+        If SrcObj.Marks Is Nothing = False Then
             ReDim Marks(SrcObj.Marks.GetUpperBound(0))
             For I As Integer = SrcObj.Marks.GetLowerBound(0) To SrcObj.Marks.GetUpperBound(0)
                 Marks(I) = SrcObj.Marks(I)
@@ -105,11 +107,12 @@ Public Class Instrument_VisualSetup_Class
                     End If
 
                     If StrComp(Mid(reader.Name, 1, 16), "StringColorArray", CompareMethod.Text) = 0 Then
-                        ' Only the last character is read as the index, so string colours are
-                        ' numbered 0 to 9.
-                        Dim I As Integer = CInt(Microsoft.VisualBasic.Right(reader.Name, 1))
+                        ' The rest of the name after "StringColorArray" is the index, so
+                        ' StringColorArray11 fills slot 11.
+                        Dim I As Integer = CInt(Mid(reader.Name, 17))
                         If I > C2 Then C2 = I
                         If StringColorArray Is Nothing Then ReDim StringColorArray(10)
+                        If I > StringColorArray.GetUpperBound(0) Then ReDim Preserve StringColorArray(I)
                         StringColorArray(I) = util_GetColorFromString(reader.ReadString)
                     End If
                 End If
@@ -122,8 +125,8 @@ Public Class Instrument_VisualSetup_Class
         End While
 
         ' Trims to the highest index seen. For example, Mark0 to Mark12 give 13 entries.
-        If Cont <> 0 Then ReDim Preserve Marks(Cont)
-        If C2 <> 0 Then ReDim Preserve StringColorArray(C2)
+        If Marks Is Nothing = False Then ReDim Preserve Marks(Cont)
+        If StringColorArray Is Nothing = False Then ReDim Preserve StringColorArray(C2)
     End Sub
 
     ''' <summary>
