@@ -64,7 +64,7 @@ Public Class RiffParserClass
     Private gh As GCHandle          ' used at file load
     Private FilePos As Long = 0
     ''' <summary>
-    ''' Set to UBound(FileData), the byte count minus one, and used as the limit for header reads.
+    ''' Set to the byte count of FileData and used as the limit for header reads.
     ''' </summary>
     Private FileLength As Integer = 0
     Private ChunkList() As ChunkStruct
@@ -78,6 +78,7 @@ Public Class RiffParserClass
     Default Public ReadOnly Property Chunk(ByVal Index As Integer) As ChunkInfoCLASS    'chunk info. index is the chunk index value
         Get
             Try
+                If Not ValidChunk(Index) Then Return Nothing
                 Dim ret As New ChunkInfoCLASS
                 ret.ID = ChunkList(Index).ID
                 ret.ExtraId = ChunkList(Index).ExtraData
@@ -121,7 +122,7 @@ Public Class RiffParserClass
             ' goes through DataPtr plus an offset.
             gh = GCHandle.Alloc(FileData, GCHandleType.Pinned)
             DataPtr = gh.AddrOfPinnedObject
-            FileLength = UBound(FileData)
+            FileLength = FileData.Length
             FileOpened = True
 
         Catch ex As Exception
@@ -132,6 +133,11 @@ Public Class RiffParserClass
     End Function
     Public Sub CloseFile()
         If (ff <> -1) Then FileClose(ff)
+        If gh.IsAllocated Then gh.Free()
+        DataPtr = IntPtr.Zero
+        FileData = Nothing
+        FileLength = 0
+        FileOpened = False
     End Sub
     ''' <summary>
     ''' Builds ChunkList in file order. Containers are pushed on OrderList and popped once FilePos
@@ -184,6 +190,7 @@ Public Class RiffParserClass
                     ' child instead of skipping the body. EndPos counts from before the form type
                     ' because the size includes it: data at 20 with size 25 gives EndPos 20 + 26 =
                     ' 46.
+                    If CLng(ChunkList(NewI).Data_FilePos) + ChunkList(NewI).AlignedDataSize > Integer.MaxValue Then Exit While
                     INC_OrderI()
                     OrderList(OrderI).ChunkI = NewI
                     OrderList(OrderI).EndPos = ChunkList(NewI).Data_FilePos + ChunkList(NewI).AlignedDataSize
@@ -191,12 +198,13 @@ Public Class RiffParserClass
 
                     ChunkList(NewI).ExtraData = "1234"
                     util_ReadFile_ToString(ChunkList(NewI).ExtraData)
+                    If CLng(ChunkList(NewI).Data_FilePos) + ChunkList(NewI).AlignedDataSize > Integer.MaxValue Then Exit While
                     INC_OrderI()
                     OrderList(OrderI).ChunkI = NewI
                     OrderList(OrderI).EndPos = ChunkList(NewI).Data_FilePos + ChunkList(NewI).AlignedDataSize
 
                 Case Else
-                    FilePos = ChunkList(NewI).Data_FilePos + ChunkList(NewI).AlignedDataSize
+                    FilePos = CLng(ChunkList(NewI).Data_FilePos) + ChunkList(NewI).AlignedDataSize
             End Select
         End While
     End Sub
@@ -239,7 +247,7 @@ Public Class RiffParserClass
         'get header
         util_ReadFile_ToString(NewID)
 
-        util_ReadFile_ToInt(NewDataSize)
+        If Not util_ReadFile_ToInt(NewDataSize) Then GoTo skip
         ' A size of 2^31 or more reads back negative and stops the parse without adding a chunk.
         If NewDataSize < 0 Then GoTo skip
 
