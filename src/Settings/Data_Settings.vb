@@ -591,10 +591,11 @@ Public Module AppSettings
             settings.Indent = True
 
             xmlFile = XmlWriter.Create(Filename, settings)
-
-            Dim serializer As New XmlSerializer(wArray.GetType)
-            serializer.Serialize(xmlFile, wArray)
-            xmlFile.Close()
+            Using xmlFile
+                Dim serializer As New XmlSerializer(wArray.GetType)
+                serializer.Serialize(xmlFile, wArray)
+                xmlFile.Close()
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -610,10 +611,11 @@ Public Module AppSettings
         Try
             Dim xmlFile As XmlReader
             xmlFile = XmlReader.Create(Filename)
-
-            Dim deserializer As New XmlSerializer(wArray.GetType)
-            wArray = DirectCast(deserializer.Deserialize(xmlFile), Array)
-            xmlFile.Close()
+            Using xmlFile
+                Dim deserializer As New XmlSerializer(wArray.GetType)
+                wArray = DirectCast(deserializer.Deserialize(xmlFile), Array)
+                xmlFile.Close()
+            End Using
             Return True
         Catch ex As Exception
             Return False
