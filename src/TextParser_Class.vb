@@ -15,10 +15,9 @@ Public Class TextParser_Class
 
     Public Function GetPreviousLine(ByRef wLine As String) As Boolean
 
-        Dim c As Integer = InStrRev(wText, vbLf, curCharPos)
+        Dim c As Integer = InStrRev(Left$(wText, curCharPos - 1), vbLf)
 
-        ' When the cursor is past the end, InStrRev with that start position finds nothing, so the
-        ' whole text is searched instead.
+        ' When the cursor is past the end, the whole text is searched.
         If curCharPos > Len(wText) Then
             c = InStrRev(wText, vbLf)
         End If
@@ -27,9 +26,8 @@ Public Class TextParser_Class
             Return False
         End If
 
-        ' This puts the cursor on the last character of the previous line. If the vbLf is the
-        ' first character, the cursor becomes 0 and GetCurLine returns False.
-        curCharPos = c - 1
+        ' This puts the cursor on the vbLf that ends the previous line.
+        curCharPos = c
         Return GetCurLine(wLine)
     End Function
 
@@ -70,12 +68,12 @@ Public Class TextParser_Class
 
         ' For example, with "ab" & vbLf & "cd" and the cursor at 4, start is 4 and the end is 6,
         ' so wLine is "cd" and CurLine_EndCharN is 5.
-        Dim start As Integer = 1 + InStrRev(wText, vbLf, curCharPos)
+        Dim start As Integer = 1 + InStrRev(Left$(wText, curCharPos - 1), vbLf)
         Dim [end] As Integer = InStr(curCharPos, wText, vbLf)
 
         If [end] = 0 Then [end] = Len(wText) + 1
 
-        ' This happens when the cursor sits on a vbLf that ends an empty line.
+        ' An empty line gives start equal to [end], so the Else branch also returns an empty string.
         If start = [end] + 1 Then
             wLine = ""
         Else

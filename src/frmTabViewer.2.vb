@@ -74,7 +74,7 @@ Partial Public Class frmTabViewer
             End If
 
             TextParser = New TextParser_Class
-            TextParser.curCharPos = RTB.SelectionStart
+            TextParser.curCharPos = RTB.SelectionStart + 1
             TextParser.wText = RichTextBox1.Text
         End If
 
@@ -170,7 +170,7 @@ Partial Public Class frmTabViewer
                                 TextParser.curCharPos = TabLine.RTFStartChar
                                 Do While TextParser.GetPreviousLine(tmpLine) = True
                                     If IsTabLine(tmpLine, PrevHighCharN, PrevLowCharN) = True Then
-                                        RichTextBox1.SelectionStart = TextParser.curCharPos
+                                        RichTextBox1.SelectionStart = TextParser.curCharPos - 1
                                         Exit Do
                                     End If
                                 Loop

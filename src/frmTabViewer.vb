@@ -149,7 +149,7 @@ Partial Public Class frmTabViewer
             CurrentTabLines.Clear()
 
             'get the text around the cursor
-            TP.curCharPos = .SelectionStart
+            TP.curCharPos = .SelectionStart + 1
             If TP.GetCurLine(CurLine) = False Then Return False
             If TabUtils.IsTabLine(CurLine, TL_Start, TL_End) AndAlso (XMin >= TL_Start And XMin <= TL_End) Then
                 Dim CurLine_i As Integer

@@ -489,6 +489,15 @@ Public Class TabEditorTests
             Assert.Equal({"3:2=A", "2:1=C", "1:0=E", "1:3=G", "2:3=D", "3:4=B", "1:13=F", "6:5=A"}, Shown.Select(Function(x) x.Split(" "c).Last))
             Assert.False(frm.RichTextBox1.ReadOnly)
 
+            ' The caret at the start of a line plays from that line's block: inside block 1, both
+            ' blocks; on the empty line after it, block 2 only.
+            PutCaret(frm, 4, 0)
+            S = PlayAndRecord(frm)
+            Assert.Equal(Block1.Concat(Block2), NotesInOrder(S, Block1.Concat(Block2).ToArray))
+            PutCaret(frm, 8, 0)
+            S = PlayAndRecord(frm)
+            Assert.Equal(Block2, NotesInOrder(S, {60, 62, 59, 77}))
+
             ' Stop in block 1: block 2 is not heard.
             PutCaret(frm, 2, 1)
             S = PlayAndRecord(frm, Sub() If ShownNotes(frm).Contains("2:1=C") Then frm.StopButton.PerformClick())
