@@ -251,6 +251,7 @@ Public Class ctrlAudioInput
             End If
 
             Me.PrevNote = tmpOct
+            PrevNoteCounter = 0
 
         Else
             PrevNoteCounter += 1
@@ -307,12 +308,14 @@ Public Class ctrlAudioInput
         tmpC1 = util_Class.MergeColors(Me.ValidInputColor1, Me.NoInputColor, ColorPerc)
         tmpC2 = util_Class.MergeColors(Me.ValidInputColor2, Me.NoInputColor, ColorPerc)
 
-        Dim LinearGRADBrush As System.Drawing.Drawing2D.LinearGradientBrush
-        LinearGRADBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(tmpX, tmpY), New Point(tmpX + tmpW, tmpY + tmpH), tmpC1, tmpC2)
-        e.Graphics.FillEllipse(LinearGRADBrush, tmpX, tmpY, tmpW, tmpH)
+        Using LinearGRADBrush As New System.Drawing.Drawing2D.LinearGradientBrush(New Point(tmpX, tmpY), New Point(tmpX + tmpW, tmpY + tmpH), tmpC1, tmpC2)
+            e.Graphics.FillEllipse(LinearGRADBrush, tmpX, tmpY, tmpW, tmpH)
+        End Using
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        e.Graphics.DrawEllipse(New Pen(tmpC1, CSng(DPI.ScaleX(1))), tmpX, tmpY, tmpW, tmpH)
+        Using tmpPen As New Pen(tmpC1, CSng(DPI.ScaleX(1)))
+            e.Graphics.DrawEllipse(tmpPen, tmpX, tmpY, tmpW, tmpH)
+        End Using
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.Default
     End Sub
 
