@@ -245,8 +245,12 @@ Public Class ctrlExerciseHistory
                         rect.Width = hDayBlockWidth - hDaysBar_AddWidth
                         rect.Height = hExBlockHeight - hExTitle_AddHeight
 
-                        gr.FillRectangle(New SolidBrush(c), rect)
-                        gr.DrawRectangle(New Pen(cB), rect)
+                        Using fillBrush As New SolidBrush(c)
+                            gr.FillRectangle(fillBrush, rect)
+                        End Using
+                        Using borderPen As New Pen(cB)
+                            gr.DrawRectangle(borderPen, rect)
+                        End Using
 
                         b.rect = rect
                         b.i1 = i
