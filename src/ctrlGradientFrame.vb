@@ -6,6 +6,7 @@ Public Class ctrlGradientFrame
     Inherits System.Windows.Forms.UserControl
     Dim Dpi As New CDPI_Class
     Dim wHandleDPI As Boolean
+    Dim DpiScaled As Boolean
     Dim pvBackColor1 As Color
     Dim pvBackColor2 As Color
     Dim pvBorderColor As Color
@@ -115,18 +116,23 @@ Public Class ctrlGradientFrame
         Dim gradbrush As New Drawing2D.LinearGradientBrush(New Point(0, iLen), New Point(0, Me.ClientRectangle.Height), pvBackColor1, pvBackColor2)
 
         e.Graphics.FillRectangle(gradbrush, Rect)
+        gradbrush.Dispose()
 
         ' The one-pixel pen draws one pixel past the given width and height, so Width - 1 and
         ' Height - 1 keep the right and bottom edges visible.
-        e.Graphics.DrawRectangle( _
-            New Pen(pvBorderColor), 0, iLen, _
-            Me.ClientRectangle.Width - 1, _
-            Me.ClientRectangle.Height - (iLen + 1))
+        Using borderPen As New Pen(pvBorderColor)
+            e.Graphics.DrawRectangle( _
+                borderPen, 0, iLen, _
+                Me.ClientRectangle.Width - 1, _
+                Me.ClientRectangle.Height - (iLen + 1))
+        End Using
 
         If ShowText Then
             ' The caption sits at a fixed 2,2 offset in the control's ForeColor, over the
             ' gradient.
-            e.Graphics.DrawString(pvText, wFont, New SolidBrush(Me.ForeColor), 2, 2)
+            Using textBrush As New SolidBrush(Me.ForeColor)
+                e.Graphics.DrawString(pvText, wFont, textBrush, 2, 2)
+            End Using
         End If
 
     End Sub
@@ -141,7 +147,7 @@ Public Class ctrlGradientFrame
 
         ' Children are only moved when HandleDPI is set and the horizontal DPI differs from the 96
         ' baseline.
-        If wHandleDPI AndAlso Dpi.GetDpiX <> 96 Then
+        If wHandleDPI AndAlso Not DpiScaled AndAlso Dpi.GetDpiX <> 96 Then
             ' DPI aware dialog
 
 
@@ -149,6 +155,7 @@ Public Class ctrlGradientFrame
                 ctrl.Top = Dpi.ScaleY(ctrl.Top)
                 ctrl.Left = Dpi.ScaleY(ctrl.Left)
             Next
+            DpiScaled = True
 
 
         End If
