@@ -326,6 +326,7 @@ Public Class ctrlMidiBand_Event
             End If
         End If
         If e.KeyChar = Chr(27) Then
+            TextBox1.Text = ""
             TextBox1.Visible = False
         End If
     End Sub
@@ -338,6 +339,7 @@ Public Class ctrlMidiBand_Event
         If GetChord_NameAndType_FromString(Trim(TextBox1.Text), ChordNote, ChordType, False) Then
             Dim tmpChord As ChordClass = GetChordObj_FromType(ChordType)
             If tmpChord Is Nothing = False Then
+                TextBox1.Text = ""
                 RaiseEvent DoUndo(MultiLNG_Class.GetCaption("ctrlMidiBand_Event.Message20", "Edit event", "", "", "", ""), True, wOBJ.ID)
                 wOBJ.ChordType = tmpChord.Name
                 wOBJ.ChordNote = ChordNote
