@@ -77,7 +77,7 @@ Public Class ctrlMidiBand_EventList
 
         ' Unrounded rows that fit, so a partly visible last row still counts when deciding whether
         ' the scroll bar is needed.
-        ControlsCount = Me.ClientRectangle.Height / ctrlMidiBand_Event.ControlHeight
+        ControlsCount = Me.ClientRectangle.Height / (ctrlMidiBand_Event.ControlHeight + 4)
 
         If ResetPosition Then
             CurPos = 0
@@ -267,7 +267,9 @@ Public Class ctrlMidiBand_EventList
 
 
                     If CurEvent.isPlaying Then
-                        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(255, 238, 215, 170)), 0, wTop, Me.RulerWidth - 1, ctrlMidiBand_Event.ControlHeight + 1)
+                        Using PlayingBrush As New SolidBrush(Color.FromArgb(255, 238, 215, 170))
+                            e.Graphics.FillRectangle(PlayingBrush, 0, wTop, Me.RulerWidth - 1, ctrlMidiBand_Event.ControlHeight + 1)
+                        End Using
                     End If
 
                     e.Graphics.DrawString(StringPos, Me.Font, System.Drawing.Brushes.Black, 2, wTop + 2)
@@ -284,6 +286,9 @@ Public Class ctrlMidiBand_EventList
 
         e.Graphics.DrawRectangle(BorderPen, 0, 0, Me.RulerWidth - 1, Me.ClientRectangle.Height)
         e.Graphics.DrawRectangle(Pens.Gray, 0, 0, Me.ClientRectangle.Width - 1, Me.ClientRectangle.Height - 1)
+
+        PositionBrush.Dispose()
+        BorderPen.Dispose()
     End Sub
 
     Private Sub ctrlMidiBand_EventList_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
@@ -379,7 +384,7 @@ Public Class ctrlMidiBand_EventList
         For J = 0 To Me.Controls.Count - 1
             If TypeOf Me.Controls(J) Is ctrlMidiBand_Event Then
                 CurEvent = CType(Me.Controls.Item(J), ctrlMidiBand_Event)
-                If CurEvent.SrcEvent.ID = CurID Then ' iss found
+                If CurEvent.Visible AndAlso CurEvent.SrcEvent.ID = CurID Then ' iss found
                     Exit Sub
                 End If
             End If
