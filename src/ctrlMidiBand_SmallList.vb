@@ -391,6 +391,7 @@ Public Class ctrlMidiBand_SmallList
                 Dim tmpInfo As New MidiBand.Extra_Pars
                 tmpInfo.DestObj = moveEvent_destOBJ
                 RaiseEvent SpecialMessage(MidiBand.SpecialMessages_ENUM.MoveSingleEvent_DragDrop, moveEvent_areaObj.wEvent, tmpInfo)
+                lmouseDown_HandledDrumsPattern = True
             End If
             moveEvent_areaObj = Nothing
             moveEvent_destOBJ = Nothing
@@ -482,7 +483,7 @@ Public Class ctrlMidiBand_SmallList
                         tmpInfoADD.ClickX -= Int(tmpInfoADD.ClickX)
                         tmpInfoADD.ClickX *= (myArea.DPattern_BeatsPerBar / 4)
                         tmpYpix = DPI.ScaleY(DrumEditor_EventHeight)
-                        tmpInfoADD.ClickY = (e.Y - DPI.ScaleY(DrumEditor_StartY)) / 70        'per risoluzione 96-DPI
+                        tmpInfoADD.ClickY = (e.Y - DPI.ScaleY(DrumEditor_StartY)) / DPI.ScaleY(70)        'per risoluzione 96-DPI
                         RaiseEvent DrumPattern_DoMod(myArea.wEvent.ID, tmpInfoADD)
                         Return True
                     End If
@@ -511,7 +512,7 @@ Public Class ctrlMidiBand_SmallList
         Dim DrawPlaybackCursorLine_NOW As Boolean = Paint_DrawPlaybackCursorLine_FLAG
         Paint_DrawPlaybackCursorLine_FLAG = False
 
-        If Me.EventList Is Nothing Then Exit Sub    ' 2011-05-11
+        If Me.EventList Is Nothing Then tmpBC.Dispose() : Exit Sub    ' 2011-05-11
 
         ' Blocks start below 16 px of bar:beat labels, plus 8 px more when the ruler is shown.
         ' Both are DPI-scaled.
@@ -638,6 +639,11 @@ Public Class ctrlMidiBand_SmallList
             e.Graphics.FillRectangle(wColor_Active, x, y, moveEvent_areaObj.Width, moveEvent_areaObj.Height)
             e.Graphics.DrawRectangle(wPen_Active, x, y, moveEvent_areaObj.Width - 1, moveEvent_areaObj.Height - 1)
             e.Graphics.DrawString(tmpMovingChord, ChordFont, Brushes.Black, x + moveEvent_areaObj.Width / 2 - tmpMovingChordSIZE.Width / 2, y + moveEvent_areaObj.Height / 2 - tmpMovingChordSIZE.Height / 2)
+            wColor_Active.Dispose()
+            wPen_Active.Dispose()
+            NormalEventBrush.Dispose()
+            NoteChordETHPen.Dispose()
+            tmpBC.Dispose()
 
             ' Returning before EventAreaCol.Clear keeps the hit areas from the last normal paint
             ' for the whole drag, and moveEvent_areaObj still points into that list.
@@ -700,6 +706,7 @@ Public Class ctrlMidiBand_SmallList
                     Dim PlaybackCursor_Line As New Pen(Color.Black)
                     PlaybackCursor_Line.Width = 2
                     e.Graphics.DrawLine(PlaybackCursor_Line, tmpCursorPosX, DPI.ScaleY(DrumEditor_StartY), tmpCursorPosX, Ih + tmpEvenEventH)
+                    PlaybackCursor_Line.Dispose()
                     DrawPlaybackCursorLine_NOW = False
                 End If
             End If
@@ -728,6 +735,9 @@ Public Class ctrlMidiBand_SmallList
         Next
         '---draw line
         e.Graphics.DrawRectangle(Pens.Gray, 0, 0, Me.ClientRectangle.Width - 1, Me.ClientRectangle.Height - 1)
+        NormalEventBrush.Dispose()
+        NoteChordETHPen.Dispose()
+        tmpBC.Dispose()
 
 
         If selectEvent_Active = True Then
@@ -810,9 +820,9 @@ Public Class ctrlMidiBand_SmallList
         areaObj.DPattern_SubBeatN = subBeatN
         areaObj.DPattern_BeatsPerBar = dPattern.BeatsPerBar
 
-        ' The bound is inclusive, so one extra bar is walked to cover the part shifted by
-        ' subBeatN. Hits outside 0 to Length are dropped.
-        For BeatsLoop = 0 To wEvent.Length / dPattern.BeatsPerBar
+        ' The bound is inclusive and includes subBeatN, so every bar the shifted block reaches
+        ' is walked. Hits outside 0 to Length are dropped.
+        For BeatsLoop = 0 To (wEvent.Length + subBeatN) / dPattern.BeatsPerBar
             '---draw the entire DrumPattern
             For Each pEvent In eventList_WITH_offset
                 MidiBeatN = pEvent.MidiBeatN - subBeatN + BeatsLoop * dPattern.BeatsPerBar
@@ -823,10 +833,11 @@ Public Class ctrlMidiBand_SmallList
                     MyRect.Y = tmpY + SoundNList(pEvent.SoundN) * tmpYpix
                     MyRect.Height = tmpYpix
                     MyBrush = New System.Drawing.Drawing2D.LinearGradientBrush(MyRect, Me.drumPatternPen(SoundNList(pEvent.SoundN)).Color, Color.White, System.Drawing.Drawing2D.LinearGradientMode.ForwardDiagonal)
-                    ' HitTime keeps the pattern's own beat, not the block-relative one, so
-                    ' DrumPattern_DoMod addresses the hit inside the pattern.
-                    areaObj.DPattern_Hits.Add(New EventArea_DPatternHit_Class(MyRect, pEvent.MidiBeatN, pEvent.SoundN))
+                    ' HitTime is the hit's beat in the bar as the pattern editor holds it, rotated
+                    ' so that the block's left edge is beat 0, so DrumPattern_DoMod addresses it.
+                    areaObj.DPattern_Hits.Add(New EventArea_DPatternHit_Class(MyRect, MidiBeatN Mod dPattern.BeatsPerBar, pEvent.SoundN))
                     e.Graphics.FillRectangle(MyBrush, MyRect)
+                    MyBrush.Dispose()
                     e.Graphics.DrawRectangle(Me.drumPatternPen(SoundNList(pEvent.SoundN)), MyRect)
                 End If
             Next pEvent

@@ -361,6 +361,32 @@ Public Class MidiBandTests
     End Sub
 
     <Fact>
+    Public Sub SmallViewEditModeDeletesTheClickedHitOfAChordThatStartsInsideABar()
+        Dim frm = OpenBand()
+        Try
+            AddChords(frm, "0:Major", "7:Major")
+            ' The first chord is cut to 3 beats, so the second starts on the pattern's beat 4.
+            Chords(frm)(0).Selected = True
+            Chords(frm)(1).Selected = False
+            frm.btnDecSize.PerformClick()
+            ShowTabOf(frm, frm.btnDrumPattern_SelChord)
+            frm.btnSmallView_Edit.PerformClick()
+            Dim View As ctrlMidiBand_SmallList = frm.EventListSmallView
+            View.DrawToBitmap(New Drawing.Bitmap(View.Width, View.Height), View.ClientRectangle)
+            ' The kick drawn on the second chord's beat 2 is the pattern's first beat.
+            Dim Area As Object = CType(PrivateField(View, "EventAreaCol"), Collections.IEnumerable).Cast(Of Object).First(Function(a) a.wEvent Is Chords(frm)(1))
+            Dim Hit As Object = CType(Area.DPattern_Hits, Collections.IEnumerable).Cast(Of Object).First(Function(h) h.HitSound = 36 AndAlso h.wRect.X > Area.Left)
+            Dim At As Rectangle = Hit.wRect
+            GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(View, New Object() {New MouseEventArgs(MouseButtons.Right, 1, At.X + 1, At.Y + 1, 0)})
+            Dim After As String() = Hits(ReadPattern(frm.DPatternEditorControl1.GetXMLString()))
+            Assert.Equal(11, After.Length)
+            Assert.DoesNotContain(After, Function(h) h.StartsWith("1/36/"))
+        Finally
+            CloseBand(frm)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SaveAsExportsTheSongToMidiAndAudioWithRepeatsAndCountIn()
         Dim MidiPath As String = TempFile("song.mid")
         Dim AudioPath As String = TempFile("song.wma")
