@@ -74,6 +74,9 @@ Public Class frmExEarTraining_ChordTypes1
     End Sub
 
     Protected Overrides Sub StartInitializeControls()
+        For i As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+            FlowLayoutPanel1.Controls(i).Dispose()
+        Next
         FlowLayoutPanel1.Controls.Clear()
         Dim Current As Button, CurChord As ChordClass
         For Each CurChord In Me.CheckedListBox2.CheckedItems
@@ -131,11 +134,11 @@ Public Class frmExEarTraining_ChordTypes1
     End Sub
     Protected Overrides Sub ValidateSettings()
         If Me.CheckedListBox1.CheckedItems.Count = 0 Then Me.CheckedListBox1.SetItemCheckState(0, CheckState.Checked)
-        If Me.CheckedListBox2.CheckedItems.Count = 0 Then
-            ' When no chord type is checked, items 6 and 10 are checked as the default. The list
-            ' must hold at least 11 chords for this.
-            Me.CheckedListBox2.SetItemCheckState(6, CheckState.Checked)
-            Me.CheckedListBox2.SetItemCheckState(10, CheckState.Checked)
+        If Me.CheckedListBox2.CheckedItems.Count = 0 AndAlso Me.CheckedListBox2.Items.Count > 0 Then
+            ' When no chord type is checked, items 6 and 10 are checked as the default. A shorter
+            ' list uses its last item in place of a missing one.
+            Me.CheckedListBox2.SetItemCheckState(Math.Min(6, Me.CheckedListBox2.Items.Count - 1), CheckState.Checked)
+            Me.CheckedListBox2.SetItemCheckState(Math.Min(10, Me.CheckedListBox2.Items.Count - 1), CheckState.Checked)
         End If
         Dim i As Integer
         With CurSettings
