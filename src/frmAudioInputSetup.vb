@@ -9,6 +9,10 @@ Public Class frmAudioInputSetup
     Private Sub frmAudioInputSetup_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' This runs on Set, Cancel and the window's close box alike.
         AudioInput.CloseInput()
+        If wBrush IsNot Nothing Then
+            wBrush.Dispose()
+            wBrush = Nothing
+        End If
     End Sub
 
     Private Sub frmAudioInputSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
