@@ -48,20 +48,20 @@ Public Class frmCommonChords
 
         Me.VarRadioButtonsList = New Util_ControlArrayClass(Me.Panel3.Controls, "VarRadio")
 
-        ' Called directly to fill the chord list for the instrument already selected.
-        Me.CtrlAutomatedFretboard1_InstrumentChanged(CtrlAutomatedFretboard1.SelectedInstrumentID)
-
         'set different view
         If AppSettings.FormsSettings.GetValue(Me, "ViewNotes", "") <> "" Then : Me.RB_Notes.Checked = True
         Else : Me.RB_Fingers.Checked = True : End If
+
+        Me.SelectedAccidental = AppSettings.Global.DefaultAccidental
+        Me.BtnAccidental.Text = NotesStuffModule.AccidentalsTitle(Me.SelectedAccidental)
+
+        ' Called directly to fill the chord list for the instrument already selected.
+        Me.CtrlAutomatedFretboard1_InstrumentChanged(CtrlAutomatedFretboard1.SelectedInstrumentID)
 
         util_Class.SetSavedWindowsSize(Me)
 
         'select first chord
         If ComboBox1.Items.Count > 0 Then ComboBox1.SelectedIndex = 0
-
-        Me.SelectedAccidental = AppSettings.Global.DefaultAccidental
-        Me.BtnAccidental.Text = NotesStuffModule.AccidentalsTitle(Me.SelectedAccidental)
     End Sub
 
     Private Sub CtrlAutomatedFretboard1_FretClicked(ByVal fret As FretInfo_Class) Handles CtrlAutomatedFretboard1.FretClicked
@@ -164,7 +164,7 @@ Public Class frmCommonChords
                             ' gets the "(name)" header.
                             If OpenChordAdded = True Then ComboBox1.Items.Add(NotesStuffModule.GetNoteCaption(x2, AccidentalsEnum.Both) & c.ChordType & Space(ColumnIndentation) & "(" & ch.TranslatedName & ")")
                             If OpenChordAdded = False Then ComboBox1.Items.Add(NotesStuffModule.GetNoteCaption(x2, AccidentalsEnum.Both) & c.ChordType)
-                            ItemsList.Add(NotesStuffModule.GetNoteCaption(x2, AccidentalsEnum.Flat) & ";" & ch.Suffix & ";" & ch.TranslatedName & Util_GetChordNames(c.Note, ch.Suffix))
+                            ItemsList.Add(NotesStuffModule.GetNoteCaption(x2, AccidentalsEnum.Flat) & ";" & ch.Suffix & ";" & ch.TranslatedName & Util_GetChordNames(x2, ch.Suffix))
 
                             OpenChordAdded = False
                             Exit For
@@ -220,7 +220,10 @@ Public Class frmCommonChords
             Panel1.Visible = False
             ' Removed from the end so the remaining indexes stay valid.
             For x As Integer = Panel1.Controls.Count - 1 To 0 Step -1
+                Dim oldCtl As Control = Panel1.Controls(x)
                 Panel1.Controls.RemoveAt(x)
+                RemoveHandler oldCtl.Click, AddressOf Me.ChordLabel_Click
+                oldCtl.Dispose()
             Next
 
             'seek for any possible matches
@@ -308,15 +311,20 @@ Public Class frmCommonChords
 
         'give alternate background to (known as) chords
         If found > 0 Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.LightYellow), e.Bounds)
+            Using bgBrush As New SolidBrush(Color.LightYellow)
+                e.Graphics.FillRectangle(bgBrush, e.Bounds)
+            End Using
         Else
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromName("Window")), e.Bounds)
+            Using bgBrush As New SolidBrush(Color.FromName("Window"))
+                e.Graphics.FillRectangle(bgBrush, e.Bounds)
+            End Using
         End If
 
         If (e.State And DrawItemState.Selected) <> 0 Then
             'GradientBrush
             Dim gradBrush As New LinearGradientBrush(New Point(0, 0), New Point(0, e.Bounds.Height), Color.FromName("Window"), Color.DodgerBlue)
             e.Graphics.FillRectangle(gradBrush, e.Bounds)
+            gradBrush.Dispose()
         End If
 
         ' Text before "(" is drawn at the left in the regular font. The "(name)" part is measured
@@ -328,6 +336,7 @@ Public Class frmCommonChords
 
             e.Graphics.DrawString(RootOnly, rtFont, rtBrush, e.Bounds.Left, e.Bounds.Top)
             e.Graphics.DrawString(Strings.Right(s, Len(s) - found + 1), BoldFont, rtBrush, e.Bounds.Width - StrBounds.Width, e.Bounds.Top)
+            BoldFont.Dispose()
         Else
             'for chords without root note
             e.Graphics.DrawString(s, rtFont, rtBrush, e.Bounds)
@@ -387,8 +396,8 @@ Public Class frmCommonChords
                 variation = SelectedChordVariations(x)
 
                 If variation.OpenChord = True Then
-                    If OpenChordsFound > 0 Then radio.Text = MultiLNG_Class.GetCaption("frmCommonChords.Message21", "Open Form ") & CStr(x + 1)
-                    If OpenChordsFound = 0 Then radio.Text = MultiLNG_Class.GetCaption("frmCommonChords.Message22", "Open Form")
+                    If OpenChordsFound > 1 Then radio.Text = MultiLNG_Class.GetCaption("frmCommonChords.Message21", "Open Form ") & CStr(x + 1)
+                    If OpenChordsFound = 1 Then radio.Text = MultiLNG_Class.GetCaption("frmCommonChords.Message22", "Open Form")
                 Else
                     BarreChordsFound += 1
                     If variation.Note <> NotesEnum.None Then radio.Text = MultiLNG_Class.GetCaption("frmCommonChords.Message23", "Barre (") & NotesStuffModule.GetNoteCaption(variation.Note, AccidentalsEnum.Flat) & ")"
@@ -449,7 +458,10 @@ Public Class frmCommonChords
     ''' </summary>
     Private Sub util_CreateGraphicsBuffer()
         context = BufferedGraphicsManager.Current
-        grafx = context.Allocate(Me.Panel1.CreateGraphics(), New Rectangle(0, 0, Panel1.Width, Panel1.Height))
+        If grafx IsNot Nothing Then grafx.Dispose()
+        Using panelGraphics As Graphics = Me.Panel1.CreateGraphics()
+            grafx = context.Allocate(panelGraphics, New Rectangle(0, 0, Panel1.Width, Panel1.Height))
+        End Using
     End Sub
 
     Private Sub Panel1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.Resize
@@ -587,9 +599,9 @@ again:
         Dim CharFactor As Integer = 2
         Dim cicles As Integer = InstrumentStringsN * 2
 
-        ' When FingerStr has one character per string, FretStr is read one character per string.
+        ' When FretStr has one character per string, it is read one character per string.
         ' Otherwise two characters are read per string.
-        If ch.FingerStr.Length = InstrumentStringsN Then
+        If ch.FretStr.Length = InstrumentStringsN Then
             CharFactor = 1
             cicles = InstrumentStringsN
         End If
@@ -605,7 +617,7 @@ again:
 
             'check if a barre is required cursor
             If IsNumeric(DatumStr) = False And ch.OpenChord = False Then
-                DatumStr = Mid(ch.BarreStr, x \ CharFactor, 1) 'then draw a barre at current position
+                DatumStr = Mid(ch.BarreStr, (x + CharFactor - 1) \ CharFactor, 1) 'then draw a barre at current position
                 ' A non-numeric fret on a barre form means the string is held by the barre, so its
                 ' fret comes from BarreStr. In fingers view it is stored as a plain fret object
                 ' under the barre; in notes view it is drawn as an item so its name shows.
@@ -618,9 +630,9 @@ again:
             If IsNumeric(DatumStr) = True Then
                 'draw item
                 FretN = CInt(DatumStr) + InitialFret 'string+fret to draw
-                StringN = InstrumentStringsN + 1 - x \ CharFactor
+                StringN = InstrumentStringsN + 1 - (x + CharFactor - 1) \ CharFactor
                 Dim Fret As New FretInfo_Class
-                FingerStr = Mid(ch.FingerStr, x \ CharFactor, 1) 'to save finger used
+                FingerStr = Mid(ch.FingerStr, (x + CharFactor - 1) \ CharFactor, 1) 'to save finger used
 
                 'move up by 12 frets and start again if the fret is below zero
                 If FretN < 0 Then InitialFret += Panel1_MaxItems : GoTo again
@@ -634,7 +646,7 @@ again:
                 Fret.NoteN = NotesStuffModule.GetNote_FromMidiNote(Fret.MidiNoteN - ins.AddNote)
                 ' Index InstrumentStringsN - x equals StringN - 1, so slot 0 holds string 1. The
                 ' extra last slot and every string not played stay 0, which BtnPlay skips.
-                ChordStringsNotes(InstrumentStringsN - x \ CharFactor) = Fret.MidiNoteN
+                ChordStringsNotes(InstrumentStringsN - (x + CharFactor - 1) \ CharFactor) = Fret.MidiNoteN
 
                 'real drawing
                 Dim item As New ctrlFretboard_Item_Class
