@@ -511,8 +511,8 @@ Public Class frmExEarTraining_Fretboard
             Box.String2 = WQuestion.StringN
         Else
             ' With a single fret the box instead widens from the question's string in both
-            ' directions, stopping before the first string whose open note equals the question
-            ' note; downwards it may reach string 1, upwards only CurSettings.String2.
+            ' directions, stopping before the first string whose note at that fret equals the
+            ' question note; downwards it may reach string 1, upwards only CurSettings.String2.
             Dim x As Integer
 
             Dim val1 As Integer
@@ -527,13 +527,13 @@ Public Class frmExEarTraining_Fretboard
             'with the same note on which to draw the box
             'on the left
             For x = WQuestion.StringN - 1 To 1 Step -1
-                If GetNote_FromMidiNote(wTuning.StringTuning(x)) = WQuestion.Note Then Exit For
+                If GetNote_FromMidiNote(wTuning.StringTuning(x) + WQuestion.FretN) = WQuestion.Note Then Exit For
 
                 val1 = x
             Next
 
             For x = WQuestion.StringN + 1 To CurSettings.String2
-                If GetNote_FromMidiNote(wTuning.StringTuning(x)) = WQuestion.Note Then Exit For
+                If GetNote_FromMidiNote(wTuning.StringTuning(x) + WQuestion.FretN) = WQuestion.Note Then Exit For
 
                 val2 = x
             Next
