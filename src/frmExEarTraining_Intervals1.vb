@@ -76,6 +76,9 @@ Public Class frmExEarTraining_Intervals1
 
     Protected Overrides Sub StartInitializeControls()
         'Init Questions box
+        For i As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+            FlowLayoutPanel1.Controls(i).Dispose()
+        Next
         FlowLayoutPanel1.Controls.Clear()
         Dim ThisBtn As Button
         For Each ThisInt As IntervalClass In Me.CheckedListBox2.CheckedItems
