@@ -130,6 +130,7 @@ Public Class frmExTemplate
 
             ' A note whose due time has passed is started here, and the note is then moved from
             ' PendingMidiNotes to ActiveMidiNotes.
+            SyncLock ThreadLock
             For i = 0 To PendingMidiNotes.Count - 1
                 If PendingMidiNotes(i).StimeMS <= ThisTick Then
                     If SingleNotePlayback Then MuteActiveNotes()
@@ -146,6 +147,7 @@ Public Class frmExTemplate
                     Exit For
                 End If
             Next
+            End SyncLock
         Loop While outer
 
 
@@ -324,9 +326,8 @@ Public Class frmExTemplate
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         If isRunning Then
             Dim rtime As TimeSpan = Util_GetRunTime() 'Calculate elapsed time since start
-            ' Minutes and Seconds are components, so 65 s shows as 1:5 and whole hours are not
-            ' shown.
-            Label2.Text = MultiLNG_Class.GetCaption("frmExTemplate.Message11", "Time running: ", "", "", "", "") & rtime.Minutes & ":" & rtime.Seconds
+            ' Total minutes are shown with seconds padded to two digits, so 65 s shows as 1:05.
+            Label2.Text = MultiLNG_Class.GetCaption("frmExTemplate.Message11", "Time running: ", "", "", "", "") & Int(rtime.TotalMinutes) & ":" & rtime.Seconds.ToString("00")
         End If
     End Sub
 
