@@ -93,10 +93,17 @@ Public Class frmFindReplace
         Dim Found As Boolean
         ' Converts the 0-based SelectionStart to the 1-based index that InStr uses, then steps one
         ' place so the current match is not found again. With SelectionStart 4, a forward search
-        ' starts at 6 and a backward one at 4.
+        ' starts at 6 and a backward one at 4. With nothing selected, a forward search starts at
+        ' the caret.
         Dim find1 As Integer = RTB.SelectionStart + 1 + seek
+        If seek = 1 AndAlso RTB.SelectionLength = 0 Then find1 -= 1
+        Dim Wrapped As Boolean
         Do Until Abort
-            ' Wraps around at either end of the text.
+            ' Wraps around at either end of the text, once only.
+            If find1 < 1 OrElse find1 > RTB.TextLength Then
+                If Wrapped Then Exit Do
+                Wrapped = True
+            End If
             If find1 < 1 Then find1 = RTB.TextLength
             If find1 > RTB.TextLength Then find1 = 1
             Dim find As Integer
@@ -148,8 +155,15 @@ Public Class frmFindReplace
         Label1.Visible = False
         Dim cont As Integer = 0
         RTB.SelectionStart = 0
+        RTB.SelectionLength = 0
+        Dim last As Integer = 0
         Do While FindNextWord()
+            If Not CheckBox3.Checked AndAlso RTB.SelectionStart < last Then Exit Do
+            If CheckBox3.Checked AndAlso cont > 0 AndAlso RTB.SelectionStart >= last Then Exit Do
+            last = RTB.SelectionStart
             RTB.SelectedText = TextBox2.Text
+            ' Searching up goes on from the start of the replacement, so it is not found again.
+            If CheckBox3.Checked Then RTB.SelectionStart = last Else last = RTB.SelectionStart
             cont += 1
         Loop
         If cont = 0 Then

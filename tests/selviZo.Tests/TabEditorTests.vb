@@ -421,6 +421,15 @@ Public Class TabEditorTests
             Assert.Single(Answering(Sub() FR.Button2.PerformClick(), "OK"))
             Assert.Equal(2, Lines(frm).Count(Function(x) x.StartsWith("X|")))
             Assert.Equal(0, Lines(frm).Count(Function(x) x.StartsWith("B|")))
+            ' A replacement that the search finds again ends the run at the last match, searching
+            ' down or up.
+            FR.TextBox1.Text = "x|"
+            FR.TextBox2.Text = "X|"
+            Assert.Single(Answering(Sub() FR.Button2.PerformClick(), "OK"))
+            FR.CheckBox3.Checked = True
+            FR.TextBox2.Text = "x|"
+            Assert.Single(Answering(Sub() FR.Button2.PerformClick(), "OK"))
+            Assert.Equal(2, Lines(frm).Count(Function(x) x.StartsWith("x|")))
             Assert.Empty(Answering(Sub() FR.Close()))
         Finally
             CloseEditor(frm)
