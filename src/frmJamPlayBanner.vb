@@ -4,7 +4,9 @@ Public Class frmJamPlayBanner
 
     Private Sub wBrowser_NewWindow3(ByRef ppDisp As Object, ByRef Cancel As Boolean, ByVal dwFlags As UInteger, ByVal bstrUrlContext As String, ByVal bstrUrl As String) Handles wBrowser.NewWindow3
         Dim urlattribute As String
-        urlattribute = WebBrowser1.Document.ActiveElement.GetAttribute("href") ' Just to make sure engouh attributes were avalible
+        If WebBrowser1.Document IsNot Nothing AndAlso WebBrowser1.Document.ActiveElement IsNot Nothing Then
+            urlattribute = WebBrowser1.Document.ActiveElement.GetAttribute("href") ' Just to make sure engouh attributes were avalible
+        End If
 
         Dim target As Uri = Nothing
         If Uri.TryCreate(bstrUrl, UriKind.Absolute, target) AndAlso _
