@@ -189,7 +189,9 @@ Public Class frmKeyFinder
         If (e.State And DrawItemState.Selected) Then
             e.Graphics.FillRectangle(Brushes.Lavender, e.Bounds)
         Else
-            e.Graphics.FillRectangle(New SolidBrush(ListBox1.BackColor), e.Bounds)
+            Using BackBrush As New SolidBrush(ListBox1.BackColor)
+                e.Graphics.FillRectangle(BackBrush, e.Bounds)
+            End Using
         End If
 
         e.Graphics.DrawLine(Pens.LightGray, r.Left, r.Top, r.Left + r.Width, r.Top)
