@@ -105,6 +105,7 @@ Public Class frmMetronome
     ''' </summary>
     Private Sub BtnIncTEMPO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnIncTEMPO.Click, BtnDecTEMPO.Click
         Dim t As Button = sender
+        If Not IsNumeric(Trim(Me.TextBox1.Text)) Then Exit Sub
         Dim v As Double = Trim(Me.TextBox1.Text)
         If t.Text = "+" Then
             v += 4
@@ -128,7 +129,7 @@ Public Class frmMetronome
             If v >= MinBPM And v <= MaxBPM Then
                 ' This keeps the maximum above the typed tempo. For example, typing 120 with a
                 ' maximum of 32 sets the maximum to 130.
-                If CInt(Me.TextBox4.Text) < v Then
+                If IsNumeric(Me.TextBox4.Text) AndAlso CInt(Me.TextBox4.Text) < v Then
                     Me.TextBox4.Text = v + 10
                 End If
             End If
@@ -159,10 +160,14 @@ Public Class frmMetronome
     Private Sub ValidateValues()
         ' The order matters: TextBox1 and TextBox2 must be clamped first because TextBox4's lower
         ' bound is their sum. The upper bound of 270 equals 250 + 20, so it is never below that
-        ' lower bound. Every box must hold numeric text, or CInt throws.
+        ' lower bound. A box without numeric text first falls back to its current setting.
+        If Not IsNumeric(Me.TextBox1.Text) Then Me.TextBox1.Text = CurSettings.BPM
         Me.TextBox1.Text = util_Class.FixBound(CInt(Me.TextBox1.Text), MinBPM, MaxBPM)
+        If Not IsNumeric(Me.TextBox2.Text) Then Me.TextBox2.Text = CurSettings.IncrementValue
         Me.TextBox2.Text = util_Class.FixBound(CInt(Me.TextBox2.Text), 1, 20)
+        If Not IsNumeric(Me.TextBox3.Text) Then Me.TextBox3.Text = CurSettings.IncrementWaitBeats
         Me.TextBox3.Text = util_Class.FixBound(CInt(Me.TextBox3.Text), 4, 999)
+        If Not IsNumeric(Me.TextBox4.Text) Then Me.TextBox4.Text = CurSettings.IncrementMaximumBPM
         Me.TextBox4.Text = util_Class.FixBound(CInt(Me.TextBox4.Text), CInt(Me.TextBox1.Text) + CInt(Me.TextBox2.Text), 270)
     End Sub
 
@@ -225,7 +230,7 @@ Public Class frmMetronome
                 cT = Environment.TickCount
                 ' The beat interval in ms is 60000 / current BPM. For example, 100 BPM gives 600
                 ' ms and 120 BPM gives 500 ms.
-                If cT - LastTick2 >= (60000 / (.BPM + DiffValue)) Then
+                If BeatsCounter = 0 OrElse cT - LastTick2 >= (60000 / (.BPM + DiffValue)) Then
 
                     BeatsCounter += 1
                     ' Channel 9 is the General MIDI percussion channel, so SoundN is a drum note
@@ -308,7 +313,8 @@ Public Class frmMetronome
     End Sub
 
     ''' <summary>
-    ''' The static state keeps the last four tap intervals, newest first, across all clicks. The
+    ''' The static state keeps the last four tap intervals, newest first, across clicks until a
+    ''' pause longer than one beat at MinBPM starts a new session. The
     ''' first tap only records its time. Empty (zero) slots are left out of the average. For
     ''' example, intervals of 500, 500, 520 and 480 ms average 500 ms, which gives 120 BPM. Results
     ''' outside MinBPM..MaxBPM are ignored.
@@ -321,6 +327,10 @@ Public Class frmMetronome
         Dim tMed As Integer
         Dim NTicks As Integer
         Dim tV As Integer
+        If LastTapTicks AndAlso CurTicks - LastTapTicks > 60000 / MinBPM Then
+            Array.Clear(LastTicks, 0, LastTicks.Length)
+            LastTapTicks = 0
+        End If
         If LastTapTicks Then
             For tC = LastTicks.GetUpperBound(0) To 1 Step -1
                 LastTicks(tC) = LastTicks(tC - 1)

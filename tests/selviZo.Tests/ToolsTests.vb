@@ -381,6 +381,10 @@ Public Class ToolsTests
             Frm.BtnDecTEMPO.PerformClick()
             Frm.BtnDecTEMPO.PerformClick()
             Assert.Equal("96", Frm.TextBox1.Text)
+            ' Text that is no number is left as it is.
+            Frm.TextBox1.Text = "fast"
+            Frm.BtnIncTEMPO.PerformClick()
+            Assert.Equal("fast", Frm.TextBox1.Text)
 
             For i As Integer = 1 To 4
                 Frm.btnTap.PerformClick()
