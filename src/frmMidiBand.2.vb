@@ -252,9 +252,9 @@ Partial Public Class frmMidiBand
         Next
 
         '############ DRUMS STUFF ##########
-        CheckBox1.Checked = False
-
         Dim OP As Boolean = CheckBox1.Checked
+
+        CheckBox1.Checked = False
 
         If ActiveProject.DrumsSettings.DrumsPattern_FileName <> "" Then
 
