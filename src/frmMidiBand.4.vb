@@ -371,6 +371,7 @@ Partial Public Class frmMidiBand
                 Else
                     'cancel
                 End If
+                Dlg.Dispose()
             End If
 
         Else
@@ -724,12 +725,15 @@ Partial Public Class frmMidiBand
 
         ' Drawing is skipped while resizing. ResizeEnd refreshes the tab pages afterwards.
         If ResizingForm Then Exit Sub
-        e.Graphics.DrawImage(My.Resources.midiband_guitarback, 0, 0, My.Resources.midiband_guitarback.Width, My.Resources.midiband_guitarback.Height)
+        Using BackImage As Bitmap = My.Resources.midiband_guitarback
+            e.Graphics.DrawImage(BackImage, 0, 0, BackImage.Width, BackImage.Height)
+        End Using
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         ' Alpha 150 gray, offset 2 px, draws a translucent shadow behind the panel.
         Brush = New SolidBrush(Color.FromArgb(CInt(150), Color.Gray))
         e.Graphics.FillRectangle(Brush, Panel1.Left + 2, Panel1.Top + 2, Panel1.Width, Panel1.Height)
+        Brush.Dispose()
 
     End Sub
 
@@ -753,11 +757,14 @@ Partial Public Class frmMidiBand
         Dim Brush As SolidBrush
 
         If ResizingForm Then Exit Sub
-        e.Graphics.DrawImage(My.Resources.midiband_bassback, 0, 0, My.Resources.midiband_bassback.Width, My.Resources.midiband_bassback.Height)
+        Using BackImage As Bitmap = My.Resources.midiband_bassback
+            e.Graphics.DrawImage(BackImage, 0, 0, BackImage.Width, BackImage.Height)
+        End Using
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         Brush = New SolidBrush(Color.FromArgb(CInt(150), Color.Gray))
         e.Graphics.FillRectangle(Brush, Panel2.Left + 2, Panel2.Top + 2, Panel2.Width, Panel2.Height)
+        Brush.Dispose()
 
     End Sub
 
@@ -769,11 +776,14 @@ Partial Public Class frmMidiBand
         Dim Brush As SolidBrush
 
         If ResizingForm Then Exit Sub
-        e.Graphics.DrawImage(My.Resources.midiband_drumsback, 50, 10, My.Resources.midiband_drumsback.Width, My.Resources.midiband_drumsback.Height)
+        Using BackImage As Bitmap = My.Resources.midiband_drumsback
+            e.Graphics.DrawImage(BackImage, 50, 10, BackImage.Width, BackImage.Height)
+        End Using
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         Brush = New SolidBrush(Color.FromArgb(CInt(150), Color.Gray))
         e.Graphics.FillRectangle(Brush, Panel3.Left + 2, Panel3.Top + 2, Panel3.Width, Panel3.Height)
+        Brush.Dispose()
     End Sub
 
     Private Sub frm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
