@@ -31,6 +31,7 @@ Public Class frmPitchDetectTEST
             ' readings per second.
             System.Threading.Thread.Sleep(200)
         Loop
+        BASS_StreamFree(LG)
     End Sub
 
     Private Sub frmPitchDetectTEST_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -44,6 +45,8 @@ Public Class frmPitchDetectTEST
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        ' Allows only one test loop at a time.
+        If EndLoop = False Then Exit Sub
         Dim tInput As New AudioInputClass
         If tInput.StartInput(AudioInputClass.AudioInput_Mode.FrecDetection) = False Then
             MsgBox("Error initializing audio")
