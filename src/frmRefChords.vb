@@ -51,13 +51,11 @@ Public Class frmRefChords
         ' Setting SelectedIndex in code does not raise SelectionChangeCommitted, so the handler is
         ' called directly to draw the chord chosen above. If no chord matched DefaultChordName,
         ' the selection is -1 and nothing is drawn.
-        ComboBox2_SelectedIndexChanged(Nothing, Nothing)
-        util_Class.SetSavedWindowsSize(Me)
-
-        ' The first drawing above used the field default Both. The saved default accidental takes
-        ' effect on the next update.
+        ' The saved default accidental is set first, so the first drawing already uses it.
         SelectedAccidental = AppSettings.Global.DefaultAccidental
         BtnAccidental.Text = AccidentalsTitle(SelectedAccidental)
+        ComboBox2_SelectedIndexChanged(Nothing, Nothing)
+        util_Class.SetSavedWindowsSize(Me)
     End Sub
     Public Sub New()
         ' This call is required by the Windows Form Designer.
@@ -393,13 +391,15 @@ Public Class frmRefChords
         ' use.
         ChordsCollection.Add(TempOBJ, TempOBJ.Name)
         ChordChanged = False
+        ' The list rebuilt below then shows the saved chord as the selected one.
+        SelectedChord = TempOBJ.Name & " (" & TempOBJ.Suffix & ")"
 
         ' Every handler, this form's own included, rebuilds its chord list from this message.
         MessageClasses.MsgManager.SendMessage(MessageClasses.Messages.ChordList_Changed)
     End Sub
 
     ''' <summary>
-    ''' The list is rebuilt without restoring a selection, and Sorted orders it by display text.
+    ''' The list is rebuilt and the previous selection restored by tag, and Sorted orders it by display text.
     ''' </summary>
     Private Sub MsgHandler_MessageReceived(ByVal Msg As MessageClasses.Messages) Handles MsgHandler.MessageReceived
         Select Case Msg
@@ -409,6 +409,13 @@ Public Class frmRefChords
                 For Each Ch In ChordsCollection
                     ComboBox2.Items.Add(New StringObjClass(Ch.TranslatedName & " (" & Ch.Suffix & ")", Ch.Name & " (" & Ch.Suffix & ")"))
                 Next
+                Dim k As Integer
+                For k = 0 To ComboBox2.Items.Count - 1
+                    If CType(ComboBox2.Items.Item(k), StringObjClass).Tag = SelectedChord Then
+                        ComboBox2.SelectedIndex = k
+                        Exit For
+                    End If
+                Next k
         End Select
     End Sub
 #End Region

@@ -116,6 +116,11 @@ Public Class ToolsTests
 
             Dim S() As Single = Record(Sub() Frm.BtnPlay.PerformClick())
             Assert.True(Energy(S, 64) > 50 * Energy(S, 63))
+
+            ' The saved chord stays chosen, so another root draws it there.
+            Assert.Equal("Test Seventh (t7)", Frm.ComboBox2.Text)
+            Choose(Frm.ComboBox1, GetNoteCaption(NotesEnum.D, AccidentalsEnum.Both))
+            Assert.Equal(New Integer() {NotesEnum.C, NotesEnum.D, NotesEnum.Gb, NotesEnum.A}.OrderBy(Function(n) n), Notes(Board))
             ChordsCollection.Remove("Test Seventh")
             Frm.Close()
         End Using
