@@ -45,6 +45,7 @@ Public Class frmRefScales
         ' Setting Value raises ValueChanged, which sets Timer1.Interval and writes the setting
         ' back. The stored value must lie within 100..1000 or the TrackBar throws.
         TrackBar1.Value = AppSettings.FormsSettings.GetValue(Me, "PlayIntervalMS", "750")
+        SelectedAccidental = AppSettings.Global.DefaultAccidental
         BtnAccidental.Text = AccidentalsTitle(SelectedAccidental)
 
         ' SelectionChangeCommitted fires only for user choices, not for the SelectedIndex
@@ -81,13 +82,13 @@ Public Class frmRefScales
         ' Both a root and a scale must be selected. Text typed without a matching selection is
         ' ignored.
         If (ComboBox1.SelectedIndex <> -1) And (ComboBox2.SelectedIndex <> -1) Then
-            SelectedNote = ComboBox1.SelectedIndex
-            SelectedScaleName = ComboBox2.SelectedItem.ToString
             ' The selection has already changed, so no Cancel is offered here. The answer can only
             ' decide whether to save.
             If ScaleChanged Then
                 CheckScaleChange(False)
             End If
+            SelectedNote = ComboBox1.SelectedIndex
+            SelectedScaleName = ComboBox2.SelectedItem.ToString
             ComboBox2.Text = SelectedScaleName
             Update_SelectedScale()
         End If
@@ -439,6 +440,9 @@ Public Class frmRefScales
 
     Private Sub BtnAccidental_Click(sender As Object, e As EventArgs) Handles BtnAccidental.Click
         Dim n As AccidentalsEnum
+        If CheckScaleChange() = False Then
+            Exit Sub
+        End If
         n = GetAccidentalFromName(BtnAccidental.Text)
         n += 1
         ' Values above 2 wrap back to Sharp, so repeated clicks cycle.

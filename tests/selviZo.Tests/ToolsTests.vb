@@ -195,6 +195,20 @@ Public Class ToolsTests
             Assert.Equal(0, Dialogs.Unanswered)
             Assert.True(CType(ScalesCollection("Major Scale"), ScaleClass).isSafe)
 
+            ' An edit saved when another root is chosen keeps its own root: C major without D.
+            Choose(Frm.ComboBox2, "Major Scale")
+            Board.DrawToBitmap(New Bitmap(Board.Width, Board.Height), New Rectangle(0, 0, Board.Width, Board.Height))
+            D = Board.ItemList.First(Function(I) I.FretObj.NoteN = NotesEnum.D)
+            P = New Point(D.Rect.X + D.Rect.Width \ 2, D.Rect.Y + D.Rect.Height \ 2)
+            Dialogs.Answer("Yes")
+            Raise(Board, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, P.X, P.Y, 0))
+            Raise(Board, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, P.X, P.Y, 0))
+            Dialogs.Answer("Yes", "Root Test")
+            Choose(Frm.ComboBox1, GetNoteCaption(NotesEnum.D, AccidentalsEnum.Both))
+            Assert.Equal(0, Dialogs.Unanswered)
+            Assert.Equal("412221", CType(ScalesCollection("Root Test"), ScaleClass).Pattern)
+            ScalesCollection.Remove("Root Test")
+
             Dim S() As Single = Record(Sub() Frm.Button2.PerformClick(), 3000)
             Assert.True(Loud(S))
             ScalesCollection.Remove("Test Scale")
