@@ -75,7 +75,9 @@ Partial Public Class frmSetup
 		Butt = sender
 		Color = Util_GetColor(Butt.Name)
 		' This fills a 20 by 20 colour swatch at 6, 4 inside the button.
-		e.Graphics.FillRectangle(New SolidBrush(Color), 6, 4, 20, 20)
+		Using SwatchBrush As New SolidBrush(Color)
+			e.Graphics.FillRectangle(SwatchBrush, 6, 4, 20, 20)
+		End Using
 	End Sub
 
 	Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
@@ -293,7 +295,7 @@ Partial Public Class frmSetup
 				tmpOBJ.FirstFretSize = NewObj.FirstFretSize ' per forza di cose lo cambio poiché non lo salvo da fretboard text
 				tmpOBJ.FirstStringHeight = NewObj.FirstStringHeight
 				tmpOBJ.TotalFretsN = NewObj.TotalFretsN
-				tmpOBJ.ID = ID
+				tmpOBJ.ID = tmp.ID
 				NewObj = tmpOBJ
 			End If
 
@@ -444,7 +446,7 @@ Label1:
 			For CNT = 1 To TuningCollection.Count
 				tmpOBJ = TuningCollection.Item(CNT)
 				' Tuning IDs are compared with case here, unlike instrument IDs.
-				If tmpOBJ.ID = ID Then
+				If tmpOBJ.ID = ID AndAlso StrComp(CType(ComboBox3.SelectedItem, StringObjClass).Tag, tmpOBJ.InstrumentID) = 0 Then
 
 					If tmpOBJ.IsSafe Then
 						MsgBox(MultiLNG_Class.GetCaption("frmSetup.Message26", "This is a default tuning and can't be deleted", "", "", "", ""), MsgBoxStyle.Exclamation)
@@ -523,6 +525,7 @@ Label1:
 		tmp = GetInstrumentTuning_ByID(tuning_id, ID, False, False)
 		If tmp Is Nothing Then
 			MsgBox(MultiLNG_Class.GetCaption("frmSetup.Message28", "Error loading tuning", "", "", "", ""))
+			Exit Sub
 		End If
 		TestObjs.TuningOBJ = util_Class.CloneOBJ(tmp)
 
@@ -642,7 +645,12 @@ Label1:
 			' StringTuning's upper bound is strNum after UpdateTuning, so control 1 writes the
 			' highest index: 6 strings, bound 7, control 1 writes index 6 and control 6 writes
 			' index 1. This mirrors the read in UpdateTuning.
-			TestObjs.TuningOBJ.StringTuning(TestObjs.TuningOBJ.StringTuning.GetUpperBound(0) - INDEX) = Sender.Value
+			Dim StartFretN As Integer = 0
+			Dim tmpInst As Instrument_Class = GetInstrument_ByID(TestObjs.TuningOBJ.InstrumentID, False)
+			If Not tmpInst Is Nothing AndAlso tmpInst.BanjoStyleFretboard = True Then
+				StartFretN = tmpInst.Get_StringsStartFretN(TestObjs.TuningOBJ.StringTuning.GetUpperBound(0) - INDEX - 1)
+			End If
+			TestObjs.TuningOBJ.StringTuning(TestObjs.TuningOBJ.StringTuning.GetUpperBound(0) - INDEX) = Sender.Value - StartFretN
 		End If
 		' The 50 by 50 area starts 22 pixels left and 20 pixels up, so it covers the sharp sign
 		' drawn at X - 22, Y - 5.

@@ -16,7 +16,6 @@ Partial Public Class frmSetup
     Private Sub TuningSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button7.Click
         Const PROCNAME As String = "Tuningsave_Click"
         Dim tTun, existTun As Instrument_Tuning_Class
-        Dim tInstr As Instrument_Class
         Dim tID As String
         Dim col As New Collection
         tID = Trim(ComboBox4.Text)
@@ -32,15 +31,6 @@ Partial Public Class frmSetup
         tTun.AddNote = NumericUpDown2.Value
 
         tTun.pIsSafe = False
-        tInstr = NotesStuffModule.GetInstrument_ByID(tTun.InstrumentID, False)
-        If tInstr.BanjoStyleFretboard Then
-            ' Banjo-style instruments store each string's tuning minus its start fret, so a string
-            ' at 67 with start fret 5 is saved as 62. StringTuning is indexed from 1 here, while
-            ' start frets are read from index 0.
-            For i = 1 To UBound(tTun.StringTuning)
-                tTun.StringTuning(i) = tTun.StringTuning(i) - tInstr.Get_StringsStartFretN(i - 1)
-            Next
-        End If
 
         ' The sign of AddNote holds the direction chosen by RadioButton11.
         If RadioButton11.Checked Then tTun.AddNote = -tTun.AddNote

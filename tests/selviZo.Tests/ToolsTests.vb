@@ -521,6 +521,32 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub SetupSavesABanjoStyleTuningWithoutItsStartFretTwice()
+        Using Frm As frmSetup = Open(Of frmSetup)()
+            Try
+                Frm.TrackBar1.Value = 5
+                Raise(Frm.TrackBar1, "OnScroll", EventArgs.Empty)
+                Frm.CheckBox1.Checked = True
+                Frm.TabControl1.SelectedTab = Frm.TabPage1
+                Frm.ComboBox1.Text = "Banjo Five"
+                Frm.Button2.PerformClick()
+                Frm.TabControl1.SelectedTab = Frm.TabPage2
+                Choose(Frm.ComboBox3, "Banjo Five")
+                ' The fifth string starts at fret 5, and its control shows the note with it.
+                Dim Shown As Integer = Frm.NoteUpDownCtrl1.Value
+                Frm.ComboBox4.Text = "Mine"
+                Frm.Button7.PerformClick()
+                Assert.Equal(Shown - 5, GetInstrumentTuning_ByID("Mine", "Banjo Five", False, False).StringTuning(5))
+                Choose(Frm.ComboBox4, "Mine")
+                Frm.Button7.PerformClick()
+                Assert.Equal(Shown - 5, GetInstrumentTuning_ByID("Mine", "Banjo Five", False, False).StringTuning(5))
+            Finally
+                Frm.Button5.PerformClick()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SetupAudioTestPlaysTheTestSound()
         Using Frm As frmSetup = Open(Of frmSetup)()
             Frm.TabControl1.SelectedTab = Frm.TabPage4
