@@ -110,7 +110,7 @@ Partial Public Class frmSetup
             For Each ff In ListBox1.Items
                 ' Case-insensitive prefix test: an entry "C:\Tabs" rejects "C:\Tabs\Rock" as
                 ' already listed, but adding a parent of a listed folder is accepted.
-                If Len(FolderBrowserDialog1.SelectedPath) >= Len(ff) And Strings.Left(LCase(ff), Len(ff)) = Strings.Left(LCase(FolderBrowserDialog1.SelectedPath), Len(ff)) Then
+                If Len(FolderBrowserDialog1.SelectedPath) >= Len(ff) And Strings.Left(LCase(ff), Len(ff)) = Strings.Left(LCase(FolderBrowserDialog1.SelectedPath), Len(ff)) AndAlso (Len(FolderBrowserDialog1.SelectedPath) = Len(ff) OrElse Strings.Right(ff, 1) = IO.Path.DirectorySeparatorChar OrElse Mid(FolderBrowserDialog1.SelectedPath, Len(ff) + 1, 1) = IO.Path.DirectorySeparatorChar) Then
                     MsgBox(MultiLNG_Class.GetCaption("frmSetup.Message38", "Folder already in list:", "", "", "", "") & vbNewLine & ff)
                     Exit Sub
                 End If
