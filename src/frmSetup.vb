@@ -302,8 +302,8 @@ Partial Public Class frmSetup
         Dim FLAG_FirstStringResetsTheIstance As Boolean = False
         If evName = "btnstringcolor" Then
             ' Alpha 0 is the sentinel from Util_GetColor for "no per-string colour yet". The
-            ' dialog then starts from the default colour, and on OK every string is filled with it
-            ' before this one is set.
+            ' dialog then starts from the default colour, and on OK every string without a stored
+            ' colour is filled with it before this one is set.
             If oldColor.A = 0 Then
                 cd.Color = TestObjs.InstrumentOBJ.VisualSetup.DefaultStringColor
                 FLAG_FirstStringResetsTheIstance = True
@@ -315,9 +315,14 @@ Partial Public Class frmSetup
                 ' The array is sized TrackBar1.Value + 1, indices 0 to Value, because string
                 ' buttons read index digit + 1. With 6 strings it has 7 entries, index 0 is
                 ' unused, and BtnStringColor5 reads index 6.
+                Dim oldArr() As Color = TestObjs.InstrumentOBJ.VisualSetup.StringColorArray
                 TestObjs.InstrumentOBJ.VisualSetup.StringColorArray = New Color(TrackBar1.Value) {}
                 For i As Integer = 0 To TrackBar1.Value
-                    TestObjs.InstrumentOBJ.VisualSetup.StringColorArray(i) = TestObjs.InstrumentOBJ.VisualSetup.DefaultStringColor
+                    If oldArr IsNot Nothing AndAlso i <= oldArr.GetUpperBound(0) Then
+                        TestObjs.InstrumentOBJ.VisualSetup.StringColorArray(i) = oldArr(i)
+                    Else
+                        TestObjs.InstrumentOBJ.VisualSetup.StringColorArray(i) = TestObjs.InstrumentOBJ.VisualSetup.DefaultStringColor
+                    End If
                 Next
             Else
                 ' Clearing the array makes Util_GetColor return the transparent sentinel for every
