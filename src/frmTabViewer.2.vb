@@ -328,14 +328,13 @@ Partial Public Class frmTabViewer
             RTB.SelectionLength = 0
             HideCaret(RichTextBox1.Handle)
             'wait for time
-            Dim StartTime As Single
             Dim WaitTime As Single
-            ' The wait is in seconds, because DateAndTime.Timer counts seconds. For example,
+            ' The wait is in seconds, on a clock that does not restart at midnight. For example,
             ' BaseTabDelayMS 50 with the scrollbar at 20 gives 0.25 s. A higher scrollbar value
             ' means faster playback.
             WaitTime = CSng(BaseTabDelayMS / 10 / HScrollBar1.Value)
-            StartTime = CSng(DateAndTime.Timer)
-            Do Until DateAndTime.Timer - StartTime >= WaitTime
+            Dim WaitWatch As Stopwatch = Stopwatch.StartNew()
+            Do Until WaitWatch.Elapsed.TotalSeconds >= WaitTime
                 'prevent lock up
                 Application.DoEvents()
                 Threading.Thread.Sleep(10)
@@ -375,7 +374,7 @@ Partial Public Class frmTabViewer
         'remove format from tabline
         For StringN As Integer = 1 To wInstrument.TotalStringsN
             TabLine = CType(Block.Item(StringN), TabLineInfoClass)
-            RTB.Select(TabLine.RTFStartChar, TabLine.Length)
+            RTB.Select(TabLine.RTFStartChar - 1, TabLine.Length + 1)
             RTB.SelectionBackColor = Color.White
             RTB.SelectionLength = 0
         Next StringN
@@ -699,8 +698,9 @@ Partial Public Class frmTabViewer
         ' initialisation.
         LoadingFormFLAG = False
 
-        ' The box is checked whenever the stored value is non-empty.
-        CheckBox1.Checked = (AppSettings.FormsSettings.GetValue(Me, "ViewFretboard", "true") <> "")
+        ' The box is checked whenever the stored value is non-empty and not false.
+        Dim ViewFretboardValue As String = AppSettings.FormsSettings.GetValue(Me, "ViewFretboard", "true")
+        CheckBox1.Checked = (ViewFretboardValue <> "" AndAlso LCase(ViewFretboardValue) <> "false")
 
         UpdateDLSList()
     End Sub
