@@ -69,13 +69,13 @@ Partial Public Class frmTabViewer
         Dim TextFormatted As String
 
         'open the file
-        AllowTextFormat = False
         Try
             FileContent = System.IO.File.ReadAllText(FileName)
         Catch ex As Exception
             MsgBox(MultiLNG_Class.GetCaption("frmTabViewer.Message5", "Error opening file", "", "", "", ""), MsgBoxStyle.Exclamation)
             Return False
         End Try
+        AllowTextFormat = False
 
         'format the text
         TextFormatted = TabFormatting.PaintText_RTF(FileContent, True, True, AppSettings.Global.TabFontSize)

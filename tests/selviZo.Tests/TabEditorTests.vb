@@ -302,6 +302,14 @@ Public Class TabEditorTests
             Assert.Equal("Tab Editor [copy]", frm.Text)
             Assert.Equal(File.ReadAllText(Saved), File.ReadAllText(Path.Combine(Folder, "copy.tab")))
 
+            ' A file that cannot be read is reported, and the shown file's edits still count.
+            Assert.Single(Answering(Sub() Assert.False(frm.LoadFile(Path.Combine(Folder, "missing.tab"))), "OK"))
+            frm.RichTextBox1.Select(0, 0)
+            frm.RichTextBox1.SelectedText = "x"
+            Assert.Equal({"Tab Editor [copy]"}, Answering(Sub() frm.NewToolStripMenuItem.PerformClick(), "Cancel"))
+            frm.RichTextBox1.Select(0, 1)
+            frm.RichTextBox1.SelectedText = ""
+
             ' A changed file asks on close; Yes saves it.
             frm.RichTextBox1.Select(2, 1)
             frm.DeleteToolStripMenuItem.PerformClick()
