@@ -111,11 +111,12 @@ Public Class frmWizard
         FolderBrowserDialog1.ShowDialog(Me)
         If FolderBrowserDialog1.SelectedPath <> "" Then
             For Each i As String In ListBox3.Items
-                ' The new path is rejected when an existing entry is a case-insensitive prefix
-                ' of it. With "C:\Tabs" listed, "C:\Tabs\Rock" is refused. Adding a parent of
-                ' an existing entry is not checked.
+                ' The new path is rejected when it equals an existing entry or lies inside it,
+                ' compared case-insensitively. With "C:\Tabs" listed, "C:\Tabs\Rock" is refused.
+                ' Adding a parent of an existing entry is not checked.
                 If Len(FolderBrowserDialog1.SelectedPath) >= Len(i) And _
-                    Strings.Left(LCase(i), Len(i)) = Strings.Left(LCase(FolderBrowserDialog1.SelectedPath), Len(i)) Then
+                    Strings.Left(LCase(i), Len(i)) = Strings.Left(LCase(FolderBrowserDialog1.SelectedPath), Len(i)) And _
+                    (Len(FolderBrowserDialog1.SelectedPath) = Len(i) OrElse Strings.Right(i, 1) = IO.Path.DirectorySeparatorChar OrElse Mid(FolderBrowserDialog1.SelectedPath, Len(i) + 1, 1) = IO.Path.DirectorySeparatorChar) Then
                     MsgBox(MultiLNG_Class.GetCaption("frmWizard.Message5", "Folder already in list:", "", "", "", "") & vbNewLine & i)
                     Exit Sub
                 End If
