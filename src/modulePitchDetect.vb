@@ -89,14 +89,14 @@ Module modulePitchDetect
         Next
 
         ' Media de magnitudes (sin contar el valor maximo)
-        sum = (sum - Magnitude) / 133
+        sum = (sum - Magnitude) / 175
 
         ' Conv. a dB's
         sum_dB = 20 * Math.Log10(Magnitude)
         Mean_dB = 20 * Math.Log10(sum)
         ' The winning product must stand at least 36 dB above the mean of the others. Bin to Hz:
         ' bin 100 with UBound 4095 gives 100 / 4095 / 2 * 44100, about 538.5 Hz.
-        If (sum_dB - Mean_dB) < SignalNoise_Ratio Then
+        If Not ((sum_dB - Mean_dB) >= SignalNoise_Ratio) Then
             Return -1
         Else
             ' Calcular frecuencia
@@ -123,10 +123,10 @@ Module modulePitchDetect
 
         ' Estimar la frecuencia para las dos curvas
         ' y educir la más fiable
-        Frec1 = pvGetFrecPEAK_EX(intArray, ZeroCross1, False, False, Matches1)
+        Frec1 = pvGetFrecPEAK_EX(intArray, ZeroCross1, StereoSource, False, Matches1)
         ' This pass inverts intArray in place, so it must come after the first pass, and the
         ' caller's buffer holds inverted samples afterwards.
-        Frec2 = pvGetFrecPEAK_EX(intArray, ZeroCross2, False, True, Matches2)
+        Frec2 = pvGetFrecPEAK_EX(intArray, ZeroCross2, StereoSource, True, Matches2)
 
         ' Avg receives the larger of the two average peak heights.
         Avg = IIf(ZeroCross1 > ZeroCross2, ZeroCross1, ZeroCross2)
@@ -481,7 +481,7 @@ Module modulePitchDetect
 #Region " Metodo Combinado "
 
     ''' <summary>
-    ''' Collects up to 21 of the highest positive peaks, keeps the first group of similar height and
+    ''' Collects up to 21 of the highest positive peaks, keeps the largest group of similar height and
     ''' turns their spacing into frequencies. Matches receives each frequency that as many others
     ''' agree with as the best so far. The last of these is returned, or 0 when none has a partner.
     ''' </summary>
@@ -539,7 +539,7 @@ Module modulePitchDetect
         For z2 = 0 To intUBound Step dstep
 
             If InvertPhase Then
-                intArray(z2) = CShort(InvPhase(intArray(z2)))
+                intArray(z2) = CShort(Math.Min(InvPhase(intArray(z2)), CInt(Short.MaxValue)))
             End If
 
             ' Evaluar la constelación de puntos
@@ -639,8 +639,8 @@ Module modulePitchDetect
             ' (no simplemente el maximo encontrado)
             m = 0
             Dim ArrayIntMax_b(intMax) As INTPoint
-            ' m starts at 0, so the loop ends at the first peak with at least one other within 20
-            ' percent of its height. m is then the group size minus one.
+            ' Every peak is tried, and the largest group of peaks within 20 percent of one height
+            ' is kept. m is then the group size minus one.
             For z2 = 0 To intMax
                 Avg = Avg + ArrayIntMax(z2).Value
                 Array.Clear(ArrayIntMax_tmp, 0, intMax)
@@ -658,8 +658,7 @@ Module modulePitchDetect
                     m = n - 1
 
                     ' Recuperar los datos del grupo mas extendido
-                    Array.Copy(ArrayIntMax_tmp, ArrayIntMax_b, intMax)
-                    Exit For
+                    Array.Copy(ArrayIntMax_tmp, ArrayIntMax_b, intMax + 1)
                 End If
             Next
 
@@ -669,7 +668,7 @@ Module modulePitchDetect
             If m = 0 Then
                 Return (0.0#)
             End If
-            Array.Copy(ArrayIntMax_b, ArrayIntMax, m)
+            Array.Copy(ArrayIntMax_b, ArrayIntMax, m + 1)
             intMax = m
 
         Else
