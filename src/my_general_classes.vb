@@ -40,6 +40,7 @@ Public Class MidiFileWritterClass
                 ' At equal times a high-priority event sorts first. ArrayList.Sort is not stable,
                 ' so other events with equal times may come out in any order.
                 If HighPriority And (Not [cObj].HighPriority) Then Return -1
+                If (Not HighPriority) And [cObj].HighPriority Then Return +1
                 Return 0
             End Function
         End Class
@@ -93,8 +94,8 @@ Public Class MidiFileWritterClass
             wEvent.Stime = Stime : wEvent.HighPriority = HighPriority
             wEvent.DataBytes(0) = CByte(&HB0 + ChannelN)
             wEvent.DataBytes(1) = &H0
-            ' Only the low 8 bits are kept, so 300 becomes 44.
-            wEvent.DataBytes(2) = CByte(Bank And CInt(&HFF))
+            ' Only the low 7 bits are kept, so 300 becomes 44.
+            wEvent.DataBytes(2) = CByte(Bank And CInt(&H7F))
             EventList.Add(wEvent)
             SizeCounter += 7
         End Sub
@@ -187,7 +188,7 @@ Public Class MidiFileWritterClass
                 If wEvent.Stime < 0 Then wEvent.Stime = 0
                 ' Stime is in quarter notes and each delta is taken from the previous event. With
                 ' PPQN 192, times 1.0 then 1.5 give 96 ticks.
-                wDelayTicks = CInt((wEvent.Stime - TickCounter) * PPQN)
+                wDelayTicks = CInt(wEvent.Stime * PPQN) - CInt(TickCounter * PPQN)
                 wIndex += WriteVLengthValue(wDelayTicks, wArray, wIndex)
                 For j = 0 To wEvent.DataBytesLength
                     wArray(wIndex) = wEvent.DataBytes(j)
