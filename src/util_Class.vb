@@ -241,10 +241,11 @@ Public Class util_Class
         Try
             Dim XMLsettings As New XmlWriterSettings
             XMLsettings.Indent = True
-            Dim XW1 As XmlWriter = XmlWriter.Create(FilePath, XMLsettings)
+            Using XW1 As XmlWriter = XmlWriter.Create(FilePath, XMLsettings)
             Dim serializer As XmlSerializer = New XmlSerializer(Obj.GetType())
             serializer.Serialize(XW1, Obj)
             XW1.Close()
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -258,13 +259,14 @@ Public Class util_Class
     Public Shared Function DeSerializeOBJ_FromFile(ByVal FilePath As String, ByRef Obj As Object) As Boolean
         If System.IO.File.Exists(FilePath) Then
             Try
-                Dim wXR As XmlReader = XmlReader.Create(FilePath)
+                Using wXR As XmlReader = XmlReader.Create(FilePath)
                 ' Obj must already hold an instance of the expected type, because its runtime type
                 ' selects the serializer. Obj is replaced only on success. A missing file or a
                 ' parse failure returns False and leaves Obj as it was.
                 Dim serializer As XmlSerializer = New XmlSerializer(Obj.GetType())
                 Obj = serializer.Deserialize(wXR)
                 wXR.Close()
+                End Using
                 Return True
             Catch ex As Exception
                 Return False
