@@ -17,6 +17,7 @@ Public Class util_LinkLabel
         Public MouseOverColor As Color = Color.DodgerBlue
         Public MouseClick As Color = Color.Blue
         Public Font As Font
+        Public HoverFont As Font
 
         ''' <summary>
         ''' Field initializers run before the constructor body, so the first object gets ID 0 and
@@ -56,7 +57,7 @@ Public Class util_LinkLabel
         ControlsCol.Add(c, CStr(c.ID))
 
 
-        AddHandler wLabel.ControlRemoved, AddressOf label_Removed
+        AddHandler wLabel.ParentChanged, AddressOf label_ParentChanged
         AddHandler wLabel.MouseEnter, AddressOf label_MouseEnter
         AddHandler wLabel.MouseLeave, AddressOf label_MouseLeave
         AddHandler wLabel.MouseDown, AddressOf label_MouseDown
@@ -80,6 +81,19 @@ Public Class util_LinkLabel
         End If
     End Sub
 
+    Private Sub label_ParentChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Dim wLabel As Label = sender
+        If wLabel.Parent IsNot Nothing Then Exit Sub
+        Do While GetInfoObj(sender) IsNot Nothing
+            label_Removed(sender, Nothing)
+            RemoveHandler wLabel.ParentChanged, AddressOf label_ParentChanged
+            RemoveHandler wLabel.MouseEnter, AddressOf label_MouseEnter
+            RemoveHandler wLabel.MouseLeave, AddressOf label_MouseLeave
+            RemoveHandler wLabel.MouseDown, AddressOf label_MouseDown
+            RemoveHandler wLabel.MouseUp, AddressOf label_MouseUp
+        Loop
+    End Sub
+
     Private Sub label_MouseEnter(ByVal sender As Object, ByVal e As EventArgs)
         Dim c As ControlInfo = GetInfoObj(sender)
         If c Is Nothing Then Exit Sub
@@ -92,7 +106,10 @@ Public Class util_LinkLabel
         Dim style As FontStyle = FontStyle.Regular
         If wLabel.Font.Bold Then style = FontStyle.Bold
 
-        wLabel.Font = New Font(wLabel.Font, FontStyle.Underline Or style)
+        Dim oldHover As Font = c.HoverFont
+        c.HoverFont = New Font(wLabel.Font, FontStyle.Underline Or style)
+        wLabel.Font = c.HoverFont
+        If oldHover IsNot Nothing Then oldHover.Dispose()
 
         ' Events are passed on only for labels added with RaiseEvents set.
         If c.RaiseEvents Then
@@ -107,6 +124,10 @@ Public Class util_LinkLabel
         Dim wLabel As Label = sender
         wLabel.ForeColor = c.ForeColor
         wLabel.Font = c.Font
+        If c.HoverFont IsNot Nothing Then
+            c.HoverFont.Dispose()
+            c.HoverFont = Nothing
+        End If
 
         If c.RaiseEvents Then
             RaiseEvent MouseLeave(sender, e)
