@@ -1888,7 +1888,7 @@ Public Class DPatternEditorControl
     End Sub
 
     Private Function SaveToFile(ByVal FileName As String) As Boolean
-        Dim xmlOutput As XmlTextWriter
+        Dim xmlOutput As XmlTextWriter = Nothing
 
 
         ' Both values make up the path SavePath\FileName + FileExtension. The early exit leaves
@@ -1923,6 +1923,12 @@ Public Class DPatternEditorControl
             wFileChanged = False
             SaveToFile = True
         Catch ex As Exception
+            If xmlOutput IsNot Nothing Then
+                Try
+                    xmlOutput.Close()
+                Catch
+                End Try
+            End If
             SaveToFile = False
         End Try
 
@@ -1947,11 +1953,13 @@ Public Class DPatternEditorControl
 
         Catch ex As Exception
             MsgBox("Error: DrumPattern element not found")
+            xmlreader.Close()
             Return False
         End Try
 
         If pvLoadFromXML(xmlreader, "DrumPattern", SubBeatN) = False Then
             MsgBox("Error")
+            xmlreader.Close()
             Return False
         End If
 
