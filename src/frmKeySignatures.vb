@@ -82,12 +82,9 @@ Public Class frmKeySignatures
         ' called directly here, after Enter and in SelectKey.
         ComboBox1.SelectedIndex = 0
 
-        ComboBox_SelectedIndexChanged(Nothing, Nothing)
-
-        ' The first fill above used AccidentalsEnum.Both, and this setting only applies from the
-        ' next update.
         SelectedAccidental = Settings.AppSettings.Global.DefaultAccidental
         BtnAccidental.Text = AccidentalsTitle(SelectedAccidental)
+        ComboBox_SelectedIndexChanged(Nothing, Nothing)
 
 
         'adjust size
