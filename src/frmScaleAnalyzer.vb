@@ -56,11 +56,11 @@ Public Class frmScaleAnalyzer
 
         'Select Default Note
         ComboBox1.SelectedIndex = 0
-        ComboBox_SelectedIndexChanged(Nothing, Nothing)
 
         'Initialize Variables
         SelectedAccidental = Settings.AppSettings.Global.DefaultAccidental
         BtnAccidental.Text = AccidentalsTitle(SelectedAccidental)
+        ComboBox_SelectedIndexChanged(Nothing, Nothing)
         util_Class.SetSavedWindowsSize(Me)
     End Sub
 
