@@ -79,6 +79,9 @@ Public Class frmExEarTraining_KeyChords
     End Sub
 
     Protected Overrides Sub StartInitializeControls()
+        For i As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+            FlowLayoutPanel1.Controls(i).Dispose()
+        Next
         FlowLayoutPanel1.Controls.Clear()
         Dim Current As Button
         For Each Numeral As String In Numerals
