@@ -444,8 +444,8 @@ Partial Public Class frmEx_FretboardNotes
         wBox.Fret1 = CurSettings.Fret1
         wBox.Fret2 = CurSettings.Fret2
         ' A single-fret area would make a one-string box point straight at the answer. The box is
-        ' instead widened over neighbouring strings, stopping before any string whose open note
-        ' equals the asked note. It grows up to string 1 and down to String2.
+        ' instead widened over neighbouring strings, stopping before any string whose note at that
+        ' fret equals the asked note. It grows up to string 1 and down to String2.
         If CurSettings.Fret1 <> CurSettings.Fret2 Then
             wBox.String1 = wQ.StringN
             wBox.String2 = wQ.StringN
@@ -454,12 +454,12 @@ Partial Public Class frmEx_FretboardNotes
             Dim bottomString As Integer = topString
 
             For i As Integer = topString - 1 To 1 Step -1
-                If GetNote_FromMidiNote(wTuning.StringTuning(i)) = wQ.Note Then Exit For
+                If GetNote_FromMidiNote(wTuning.StringTuning(i) + wQ.FretN) = wQ.Note Then Exit For
                 topString = i
             Next
 
             For i As Integer = bottomString + 1 To CurSettings.String2
-                If GetNote_FromMidiNote(wTuning.StringTuning(i)) = wQ.Note Then Exit For
+                If GetNote_FromMidiNote(wTuning.StringTuning(i) + wQ.FretN) = wQ.Note Then Exit For
                 bottomString = i
             Next
             wBox.String1 = topString
