@@ -448,8 +448,9 @@ Public Class frmEx_FretboardNotes_Guitar
         wBox.Fret1 = CurSettings.Fret1
         wBox.Fret2 = CurSettings.Fret2
         ' Over a multi-fret range the box covers only the asked string. On a single fret it widens
-        ' from the asked string in both directions and stops before the first string whose open
-        ' note equals the asked note. Downward it goes as far as string 1, upward only to String2.
+        ' from the asked string in both directions and stops before the first string whose note
+        ' at that fret equals the asked note. Downward it goes as far as string 1, upward only to
+        ' String2.
         If CurSettings.Fret1 <> CurSettings.Fret2 Then
             wBox.String1 = wQuestionClass.StringN
             wBox.String2 = wQuestionClass.StringN
@@ -458,14 +459,14 @@ Public Class frmEx_FretboardNotes_Guitar
             wS1 = wQuestionClass.StringN
             wS2 = wS1
             For cnt As Integer = wQuestionClass.StringN - 1 To 1 Step -1
-                If GetNote_FromMidiNote(wTuning.StringTuning(cnt)) = wQuestionClass.Note Then
+                If GetNote_FromMidiNote(wTuning.StringTuning(cnt) + wQuestionClass.FretN) = wQuestionClass.Note Then
                     Exit For
                 Else
                     wS1 = cnt
                 End If
             Next
             For cnt As Integer = wS2 + 1 To CurSettings.String2
-                If GetNote_FromMidiNote(wTuning.StringTuning(cnt)) = wQuestionClass.Note Then
+                If GetNote_FromMidiNote(wTuning.StringTuning(cnt) + wQuestionClass.FretN) = wQuestionClass.Note Then
                     Exit For
                 Else
                     wS2 = cnt
