@@ -156,7 +156,7 @@ Public Class frmRefChords
         Dim wCombo As Windows.Forms.ComboBox
 
         Dim FretObj As FretInfo_Class
-        Dim VismazVarFretObj As ctrlFretboard_Item_Class
+        Dim ChordNoteItem As ctrlFretboard_Item_Class
 
         For Each Intv In ChordIntvColl
             TooltipText &= GetNoteCaption(SelectedNote + Intv.HSteps, ChordAccidental) & vbTab & Intv.TranslatedName & " (" & Intv.TranslatedShortName & ")" + vbCrLf
@@ -192,25 +192,25 @@ Public Class frmRefChords
 
         'Add visible frets
         For Each FretObj In Positions
-            VismazVarFretObj = New ctrlFretboard_Item_Class
-            VismazVarFretObj.Clickable = True
+            ChordNoteItem = New ctrlFretboard_Item_Class
+            ChordNoteItem.Clickable = True
 
             If FretObj.NoteN = SelectedNote Then 'Root
-                VismazVarFretObj.Colors = ctrlFretboard_Item_Colors.RootItemColor
-                VismazVarFretObj.ToolTip = MultiLNG_Class.GetCaption("frmRefChords.Message16", "Root", "", "", "", "")
+                ChordNoteItem.Colors = ctrlFretboard_Item_Colors.RootItemColor
+                ChordNoteItem.ToolTip = MultiLNG_Class.GetCaption("frmRefChords.Message16", "Root", "", "", "", "")
             Else
-                VismazVarFretObj.Colors = ctrlFretboard_Item_Colors.DefaultItemColor
-                VismazVarFretObj.ToolTip = GetNumberWithSuffix(FretObj.Par1, MultiLNG_Class.GetCaption("frmRefChords.NumbersMode", "", "", "", "", ""))
+                ChordNoteItem.Colors = ctrlFretboard_Item_Colors.DefaultItemColor
+                ChordNoteItem.ToolTip = GetNumberWithSuffix(FretObj.Par1, MultiLNG_Class.GetCaption("frmRefChords.NumbersMode", "", "", "", "", ""))
             End If
 
-            VismazVarFretObj.DrawMode = ctrlFretboard_DrawMode_Enum.Circle
+            ChordNoteItem.DrawMode = ctrlFretboard_DrawMode_Enum.Circle
             ' IDCounter is never reset, so item IDs stay unique for the life of the form.
-            VismazVarFretObj.ID = IDCounter
+            ChordNoteItem.ID = IDCounter
             IDCounter += 1
-            VismazVarFretObj.Text = FretObj.GetFixedCaption(ChordAccidental)
-            VismazVarFretObj.FretObj = FretObj
+            ChordNoteItem.Text = FretObj.GetFixedCaption(ChordAccidental)
+            ChordNoteItem.FretObj = FretObj
 
-            Me.CtrlAutomatedFretboard1.CtrlFretboard1.ItemList.Add(VismazVarFretObj)
+            Me.CtrlAutomatedFretboard1.CtrlFretboard1.ItemList.Add(ChordNoteItem)
         Next
 
         'Add invisible frets
