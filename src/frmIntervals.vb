@@ -257,9 +257,9 @@ ProssimoLabel:
         Dim lbl As Label
         Dim ctrl, ctrl2 As Control
         Dim pnl As Panel
-        Dim finddadur As Boolean
+        Dim FoundParentPanel As Boolean
         Dim radio As RadioButton
-        Dim notanumericoclikado As Integer
+        Dim ClickedMidiNote As Integer
 
         lbl = CType(sender, Label)
 
@@ -267,23 +267,23 @@ ProssimoLabel:
         For Each ctrl In Panel1.Controls
             If ctrl.Name.Contains("Panel") Then
                 pnl = CType(ctrl, Panel)
-                finddadur = False
+                FoundParentPanel = False
                 For Each ctrl2 In pnl.Controls
                     If ctrl2.Name = lbl.Name Then
-                        finddadur = True
+                        FoundParentPanel = True
                     ElseIf TypeOf ctrl2 Is RadioButton Then
                         radio = CType(ctrl2, RadioButton)
                         If radio.Checked Then selinterval = radio.Tag
                     End If
                 Next
-                If finddadur Then
+                If FoundParentPanel Then
                     If SelectedMode = IntervalTypeENUM.Ascending Then
                         ' The note plays from the root above MIDI note 60 shifted by the interval's
                         ' half steps. For example, root D (2) and HSteps 4 give 66 ascending and 58
                         ' descending.
-                        notanumericoclikado = 60 + SelectedNote + selinterval.HSteps
+                        ClickedMidiNote = 60 + SelectedNote + selinterval.HSteps
                     Else
-                        notanumericoclikado = 60 + SelectedNote - selinterval.HSteps
+                        ClickedMidiNote = 60 + SelectedNote - selinterval.HSteps
                     End If
                     'Play interval
                     Interval_ClickedInterval = selinterval
@@ -291,8 +291,8 @@ ProssimoLabel:
                     If Interval_MouseUp_Button = Windows.Forms.MouseButtons.Left Then
                         ' The previous note is stopped first so that notes never stack.
                         Midi.msgNoteOff(0, PrevMidiNote)
-                        Midi.msgNoteOn(0, notanumericoclikado, 100)
-                        PrevMidiNote = notanumericoclikado
+                        Midi.msgNoteOn(0, ClickedMidiNote, 100)
+                        PrevMidiNote = ClickedMidiNote
                         ' Toggling Enabled restarts the 4000 ms countdown, so each new note gets
                         ' its full length.
                         Timer1.Enabled = False
