@@ -6,24 +6,24 @@ Public Class frmPitchDetectTEST
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Allows only one file loop at a time.
         If EndLoop = False Then Exit Sub
-        Dim LG As Integer = BASS_StreamCreateFile(False, Label2.Text, Nothing, Nothing, BassFlags.BASS_STREAM_DECODE Or BassFlags.BASS_SAMPLE_LOOP)
+        Dim DecodeStream As Integer = BASS_StreamCreateFile(False, Label2.Text, Nothing, Nothing, BassFlags.BASS_STREAM_DECODE Or BassFlags.BASS_SAMPLE_LOOP)
         Dim tSmp(1024 * 2) As Single
-        Dim BufSTymp(4095) As Short
-        If LG = 0 Then Exit Sub
+        Dim PeakSamples(4095) As Short
+        If DecodeStream = 0 Then Exit Sub
         EndLoop = False
         Do Until EndLoop = True
             ' The FFT read moves the decode position. Restoring it lets the peak method read the
             ' same 4096 samples.
-            Dim BC As Integer = BASS_ChannelGetPosition(LG, 0)
-            BASS_ChannelGetData(LG, tSmp, BASS_DATA_FLAGS.BASS_DATA_FFT4096)
+            Dim BC As Integer = BASS_ChannelGetPosition(DecodeStream, 0)
+            BASS_ChannelGetData(DecodeStream, tSmp, BASS_DATA_FLAGS.BASS_DATA_FFT4096)
             Dim tmpFreq As Double
             tmpFreq = GetFrecFFT(tSmp)
             Label3.Text = tmpFreq
-            BASS_ChannelSetPosition(LG, BC, 0)
+            BASS_ChannelSetPosition(DecodeStream, BC, 0)
             Dim tmpFreq2 As Double
             Dim tmpAvg As Integer
-            BASS_ChannelGetData(LG, BufSTymp, 8192)
-            tmpFreq2 = GetFrecPEAK(BufSTymp, tmpAvg, True)
+            BASS_ChannelGetData(DecodeStream, PeakSamples, 8192)
+            tmpFreq2 = GetFrecPEAK(PeakSamples, tmpAvg, True)
             Label4.Text = tmpFreq2
             Label4.Text &= " - avg:" & tmpAvg
             Application.DoEvents()
@@ -31,7 +31,7 @@ Public Class frmPitchDetectTEST
             ' readings per second.
             System.Threading.Thread.Sleep(200)
         Loop
-        BASS_StreamFree(LG)
+        BASS_StreamFree(DecodeStream)
     End Sub
 
     Private Sub frmPitchDetectTEST_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
