@@ -396,20 +396,17 @@ Public Class PitchCorrelation
         Dim DistList As New List(Of Integer)
         For i As Integer = 0 To PeakList.Count - 2
             If i = PeakList.Count Then Exit For 'List is 1 item?
-            Dim tmpClymeList As New List(Of WavePeak)(PeakList.Count)
             Dim wPeakA As WavePeak = PeakList(i)
-            tmpClymeList.Add(wPeakA)
 
             For i2 As Integer = i + 1 To PeakList.Count - 1
                 Dim wAP1 As Double = wPeakA.AnglePlusArea
-                Dim wAP15 As Double = wAP1 * 0.9
-                Dim wAP2 As Double = wAP1 * 1.1
+                Dim wAPLow As Double = wAP1 * 0.9
+                Dim wAPHigh As Double = wAP1 * 1.1
 
                 Dim wAP As Double = PeakList(i2).AnglePlusArea
-                If wAP >= wAP15 And wAP <= wAP2 Then
+                If wAP >= wAPLow And wAP <= wAPHigh Then
                     DistList.Add(PeakList(i2).SamplePos - wPeakA.SamplePos)
                     wPeakA = PeakList(i2)
-                    tmpClymeList.Add(wPeakA)
                 End If
             Next
         Next
