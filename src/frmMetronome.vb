@@ -113,7 +113,7 @@ Public Class frmMetronome
             v -= 4
         End If
 
-        v = util_Class.FixBound(v, 28.0R, 250.0R)
+        v = util_Class.FixBound(v, MinBPM, MaxBPM)
         Me.TextBox1.Text = v
         ' During playback the new tempo is pushed into CurSettings, so it applies from the next
         ' beat.
@@ -153,7 +153,7 @@ Public Class frmMetronome
             Dim ts() As String
             str = Me.ListBox1.SelectedItem
             ts = Split(str, ":")
-            Midi.msgNoteOn(9, ts(1), 120)
+            Midi.msgNoteOn(Midi_Class.PercussionChannelID, ts(1), 120)
         End If
     End Sub
 
@@ -175,7 +175,7 @@ Public Class frmMetronome
         If isPlaying = False Then
             ValidateValues()
             SaveSettings()
-            Midi.SetChannelVol(9, 127)
+            Midi.SetChannelVol(Midi_Class.PercussionChannelID, 127)
 
             isPlaying = True
             Playback_SetControlStatus(False)
@@ -235,7 +235,7 @@ Public Class frmMetronome
                     BeatsCounter += 1
                     ' Channel 9 is the General MIDI percussion channel, so SoundN is a drum note
                     ' number.
-                    Midi.msgNoteOn(9, .SoundN, 127)
+                    Midi.msgNoteOn(Midi_Class.PercussionChannelID, .SoundN, 127)
                     If .VariableSpeed Then
                         ' Controllo se devo fare uno scatto
                         If BeatsCounter > .IncrementWaitBeats Then

@@ -920,8 +920,8 @@ Partial Public Class frmMidiBand
         Else
             wTempo -= 4
         End If
-        ' Steps of 4 are passed through FixBound with 28 and 200.
-        wTempo = util_Class.FixBound(wTempo, 28, 200)
+        ' Steps of 4 are passed through FixBound with MinBPM and MaxBPM.
+        wTempo = util_Class.FixBound(wTempo, MinBPM, MaxBPM)
         TextBox1.Text = wTempo
         UpdateTempo(wTempo)
 

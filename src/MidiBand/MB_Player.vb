@@ -708,7 +708,7 @@ Public Class MB_Player
             pvFreeChannels = True
 
             '_Drums Channel Lock
-            ChannelID_Drums = 9
+            ChannelID_Drums = Midi_Class.PercussionChannelID
         End If
     End Sub
 
@@ -736,7 +736,7 @@ Public Class MB_Player
             Do While pvIsPlaying And cur_barBEAT <= Project.BeatsPerBar
                 If Environment.TickCount - last_barTICKS >= half_barBEATS Then
                     If cur_barBEAT <> Project.BeatsPerBar Then
-                        Midi.msgNoteOn(9, 37, 110)
+                        Midi.msgNoteOn(Midi_Class.PercussionChannelID, 37, 110)
                     End If
                     cur_barBEAT += 1
                     last_barTICKS = Environment.TickCount
