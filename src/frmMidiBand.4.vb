@@ -731,7 +731,7 @@ Partial Public Class frmMidiBand
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         ' Alpha 150 gray, offset 2 px, draws a translucent shadow behind the panel.
-        Brush = New SolidBrush(Color.FromArgb(CInt(150), Color.Gray))
+        Brush = New SolidBrush(Color.FromArgb(150, Color.Gray))
         e.Graphics.FillRectangle(Brush, Panel1.Left + 2, Panel1.Top + 2, Panel1.Width, Panel1.Height)
         Brush.Dispose()
 
@@ -762,7 +762,7 @@ Partial Public Class frmMidiBand
         End Using
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        Brush = New SolidBrush(Color.FromArgb(CInt(150), Color.Gray))
+        Brush = New SolidBrush(Color.FromArgb(150, Color.Gray))
         e.Graphics.FillRectangle(Brush, Panel2.Left + 2, Panel2.Top + 2, Panel2.Width, Panel2.Height)
         Brush.Dispose()
 
@@ -781,7 +781,7 @@ Partial Public Class frmMidiBand
         End Using
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        Brush = New SolidBrush(Color.FromArgb(CInt(150), Color.Gray))
+        Brush = New SolidBrush(Color.FromArgb(150, Color.Gray))
         e.Graphics.FillRectangle(Brush, Panel3.Left + 2, Panel3.Top + 2, Panel3.Width, Panel3.Height)
         Brush.Dispose()
     End Sub
