@@ -173,11 +173,7 @@ Public Class frmExEarTraining_Scales1
     End Sub
     Protected Overrides Sub StartInitializeControls()
         For I As Integer = Me.FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
-            If TypeOf Me.FlowLayoutPanel1.Controls(I) Is Button Then
-                Dim oldBtn As Button = DirectCast(Me.FlowLayoutPanel1.Controls(I), Button)
-                RemoveHandler oldBtn.Click, AddressOf Answer_Click
-                oldBtn.Dispose()
-            End If
+            Me.FlowLayoutPanel1.Controls(I).Dispose()
         Next
         Me.FlowLayoutPanel1.Controls.Clear()
         Dim tBtn As Button

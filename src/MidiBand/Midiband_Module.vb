@@ -215,7 +215,6 @@ Public Class Event_Class
             Else
 
                 Dim REString As String = MultiLNG_Class.GetCaption("ctrlMidiBand_Event.Message16", "- Repeat Previous")
-                Dim RetVal As String = REString
 
                 Dim EventIndex As Integer = Me.wProject.GetEventIndex(Me.ID)
                 Dim StartBeatN As Double
@@ -231,7 +230,7 @@ Public Class Event_Class
                     End If
                 End If
 
-                Return RetVal
+                Return REString
             End If
         End Get
     End Property
