@@ -347,7 +347,7 @@ Public Class MB_Player
             Dim HalfBeat, tmpBeat As Double
             HalfBeat = RenderRate
             BeatsPBuff = wProject.BeatsPerBar
-            LastArrayUB = CInt(BeatsPBuff * HalfBeat)
+            LastArrayUB = CInt(BeatsPBuff) * CInt(HalfBeat)
             If LastArrayUB * 2 > ReadBuffer.GetUpperBound(0) Then
                 ReDim ReadBuffer(LastArrayUB * 2)
             End If
@@ -384,7 +384,7 @@ Public Class MB_Player
             Do
                 '_Catch Up
                 If (tmpClockBeatN * RenderRate) > ByteRead Then
-                    InvEventBN = (tmpClockBeatN * RenderRate) - ByteRead
+                    InvEventBN = CInt(tmpClockBeatN * RenderRate) - ByteRead
                     If InvEventBN * 2 > ReadBuffer.GetUpperBound(0) Then
                         ReDim ReadBuffer(CInt(InvEventBN * 2))
                     End If
@@ -430,6 +430,9 @@ Public Class MB_Player
         '_Silence Checking.
         Dim ClockX As Integer = CInt(RenderRate)
         Dim AvgBuffStrength As Integer
+        If ClockX * 2 > ReadBuffer.GetUpperBound(0) Then
+            ReDim ReadBuffer(ClockX * 2)
+        End If
 
         For i = 1 To 10
             ExportSynth.WriteToBuffer(ReadBuffer, ClockX)
