@@ -228,7 +228,7 @@ Public Class frmKeySignatures
 
         BtnAccidental.Text = AccidentalsTitle(SelectedAccidental)
 
-        Update_SelectedKey()
+        ComboBox_SelectedIndexChanged(Nothing, Nothing)
 
 
     End Sub

@@ -92,7 +92,7 @@ Public Class frmScaleAnalyzer
         If wAccidental > 2 Then wAccidental = AccidentalsEnum.Sharp
         SelectedAccidental = wAccidental
         BtnAccidental.Text = AccidentalsTitle(SelectedAccidental)
-        Update_SelectedScale()
+        ComboBox_SelectedIndexChanged(Nothing, Nothing)
     End Sub
 
     Private Sub ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectionChangeCommitted, ComboBox1.SelectionChangeCommitted

@@ -301,7 +301,15 @@ Public Class ToolsTests
             Dim Listed As List(Of ScaleClass) = Frm.ComboBox2.Items.Cast(Of StringObjClass).Select(Function(i) CType(ScalesCollection(i.Tag), ScaleClass)).ToList
             Assert.Contains(Listed, Function(x) x.Name = "Test Scale")
             Assert.All(Listed, Sub(x) Assert.Equal(7, x.TotalNotes))
+            ' The chosen scale is removed (as Setup does): the accidental buttons here and in Keys still work.
+            Dim Keys As frmKeySignatures = Open(Of frmKeySignatures)()
+            Choose(Frm.ComboBox2, "Test Scale")
+            Choose(Keys.ComboBox2, "Test Scale")
             ScalesCollection.Remove("Test Scale")
+            MessageClasses.MsgManager.SendMessage(MessageClasses.Messages.ScaleList_Changed)
+            Frm.BtnAccidental.PerformClick()
+            Keys.BtnAccidental.PerformClick()
+            Keys.Close()
             Frm.Close()
         End Using
     End Sub
