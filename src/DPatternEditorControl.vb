@@ -1577,6 +1577,7 @@ Public Class DPatternEditorControl
                 End If
             Next
 
+            Util_FileChanged()
             util_ListBox1_EnableControls(True)
             UpdateSoundButtons()
             evPanel.Visible = True

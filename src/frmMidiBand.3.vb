@@ -552,9 +552,9 @@ Partial Public Class frmMidiBand
         AddUNDO(MultiLNG_Class.GetCaption("frmMidiBand.Message23", "Change chord length", "", "", "", ""))
         For i = 0 To EventList.Count - 1
             If EventList(i).Selected Then
-                ' A chord only shrinks while longer than 1. With a work length of 0.5, a length of
-                ' 1.5 becomes 1.0, and 1.0 stays.
-                If EventList(i).Length > 1 Then EventList(i).Length -= ActiveProject.ChordWorkLength
+                ' A chord only shrinks while longer than 1 and than the work length. With a work
+                ' length of 0.5, a length of 1.5 becomes 1.0, and 1.0 stays.
+                If EventList(i).Length > 1 And EventList(i).Length > ActiveProject.ChordWorkLength Then EventList(i).Length -= ActiveProject.ChordWorkLength
             End If
         Next
         Reset_EventsStartTime()

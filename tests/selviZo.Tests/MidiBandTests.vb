@@ -330,6 +330,14 @@ Public Class MidiBandTests
             Answering(Sub() CallPrivate(Editor, "mnuSaveAs_Click", Nothing, EventArgs.Empty), PickName(" " & NewName & " "))
             Assert.Contains(NewName, frm.ListBox2.Items.Cast(Of Object).Select(Function(x) x.ToString))
             Assert.Equal(Hits(ReadPattern(Edited)), Hits(ReadPattern(IO.File.ReadAllText(PatternPath(NewName)))))
+
+            ' A row's sound changed in the sound picker is a change to save.
+            Assert.False(Editor.FileChanged)
+            Editor.GetType().GetField("ContextMenuwSoundN", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Editor, 42)
+            CallPrivate(Editor, "MnuSound1_Click", Nothing, EventArgs.Empty)
+            Editor.ListBox1.SelectedIndex = 0
+            CallPrivate(Editor, "btnSetSound_Click", Nothing, EventArgs.Empty)
+            Assert.True(Editor.FileChanged)
         Finally
             CloseBand(frm)
             IO.File.Delete(PatternPath(NewName))
@@ -461,6 +469,12 @@ Public Class MidiBandTests
             Assert.Equal("0Major 7Major 9Minor", Names())
             frm.btnRedo.PerformClick()
             Assert.Equal("7Major 9Minor", Names())
+
+            ' With a whole-note edit length, a one-bar chord is not shrunk to nothing.
+            frm.mnuWholeN.PerformClick()
+            SelectOnly(frm, 0)
+            frm.btnDecSize.PerformClick()
+            Assert.Equal(4.0, Chords(frm)(0).Length)
 
             frm.btnSmallView_Edit.PerformClick()
             Assert.True(frm.EventListSmallView.EditMode)
